@@ -270,7 +270,7 @@ Public Class KPAMainForm
     Private Sub KPAMainForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         ' Starts with all child screens hidden and the main menu enabled.
-        mKPAGlobals.MainMode = KPAGlobals.KPAGlobals.MainModeEnumeration.NothingSelectedMode
+        mKPAGlobals.MainMode = Global.KPAGlobals.KPAGlobals.MainModeEnumeration.NothingSelectedMode
 
     End Sub
 
@@ -315,7 +315,7 @@ Public Class KPAMainForm
 
         ' The data access returns either DBNull or a DataRow array, so the result is typed
         ' Object and checked before the cast.
-        Count = Me.ZalteNia.GetPraeparatReihenNachStatus(KPAGlobals.KPAGlobals.PraeparatStatusEnumeration.FreigabeWarten)
+        Count = Me.ZalteNia.GetPraeparatReihenNachStatus(Global.KPAGlobals.KPAGlobals.PraeparatStatusEnumeration.FreigabeWarten)
 
         If Count IsNot DBNull.Value Then
             PraeparateFreigabeCounter = CType(Count, DataRow()).Length
@@ -323,7 +323,7 @@ Public Class KPAMainForm
             PraeparateFreigabeCounter = 0
         End If
 
-        Count = Me.ZalteNia.GetMDOReihenNachStatus(KPAGlobals.KPAGlobals.PraeparatStatusEnumeration.FreigabeWarten)
+        Count = Me.ZalteNia.GetMDOReihenNachStatus(Global.KPAGlobals.KPAGlobals.PraeparatStatusEnumeration.FreigabeWarten)
 
         If Count IsNot DBNull.Value Then
             MDOFreigabeCounter = CType(Count, DataRow()).Length
@@ -335,10 +335,10 @@ Public Class KPAMainForm
         For Each Praeparatrow As DataRow In Me.ZalteNia.MainDataSet.Tables("OFFLINE_PRP").Rows
             PraeparatStatus = Praeparatrow.Item("PST_ID")
 
-            If PraeparatStatus = KPAGlobals.KPAGlobals.PraeparatStatusEnumeration.FreigabeWarten Then
+            If PraeparatStatus = Global.KPAGlobals.KPAGlobals.PraeparatStatusEnumeration.FreigabeWarten Then
                 'Check ob Datenset komplett ist
                 'wenn nicht mit Status neu speichern
-                If PraeparatStatus = KPAGlobals.KPAGlobals.PraeparatStatusEnumeration.FreigabeWarten Then
+                If PraeparatStatus = Global.KPAGlobals.KPAGlobals.PraeparatStatusEnumeration.FreigabeWarten Then
                     ' A preparation that fails validation is left out of the export. It is put
                     ' back to NeuErfassung and saved, so it can be corrected and released
                     ' again.
@@ -364,7 +364,7 @@ Public Class KPAMainForm
                         FehlerNachricht.Append(MLString.ml_string(54, "zurückgesetzt"))
                         MessageBox.Show(FehlerNachricht.ToString(), MLString.ml_string(55, "Export nicht möglich"), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                         Praeparatrow.BeginEdit()
-                        Praeparatrow("PST_ID") = KPAGlobals.KPAGlobals.PraeparatStatusEnumeration.NeuErfassung
+                        Praeparatrow("PST_ID") = Global.KPAGlobals.KPAGlobals.PraeparatStatusEnumeration.NeuErfassung
                         Praeparatrow("PST_NAME") = CStr(Me.ZalteNia.GetPraeparatStatusName(0))
                         Praeparatrow.EndEdit()
                         ' A failed save stops the whole export here without a message.
@@ -422,7 +422,7 @@ Public Class KPAMainForm
     End Sub
 
     Private Sub MasterdossiersCommandMenu_Click(ByVal sender As System.Object, ByVal e As C1.Win.C1Command.ClickEventArgs) Handles MasterdossiersCommandMenu.Click
-        mKPAGlobals.MainMode = KPAGlobals.KPAGlobals.MainModeEnumeration.MasterdossierMode
+        mKPAGlobals.MainMode = Global.KPAGlobals.KPAGlobals.MainModeEnumeration.MasterdossierMode
     End Sub
 
     Private Sub FirmenbasisdossiersCommandMenu_Click(ByVal sender As System.Object, ByVal e As C1.Win.C1Command.ClickEventArgs) Handles FirmenbasisdossiersCommandMenu.Click
@@ -434,14 +434,14 @@ Public Class KPAMainForm
             End If
         End If
 
-        mKPAGlobals.MainMode = KPAGlobals.KPAGlobals.MainModeEnumeration.FirmenbasisdossierMode
+        mKPAGlobals.MainMode = Global.KPAGlobals.KPAGlobals.MainModeEnumeration.FirmenbasisdossierMode
     End Sub
 
     Private Sub PraeparateCommandMenu_Click(ByVal sender As System.Object, ByVal e As C1.Win.C1Command.ClickEventArgs) Handles PraeparateCommandMenu.Click
         ' The wait cursor covers the screen switch, which runs synchronously through the mode
         ' callback.
         Me.Cursor = Cursors.WaitCursor
-        mKPAGlobals.MainMode = KPAGlobals.KPAGlobals.MainModeEnumeration.PraeparatMode
+        mKPAGlobals.MainMode = Global.KPAGlobals.KPAGlobals.MainModeEnumeration.PraeparatMode
         Me.Cursor = Cursors.Default
     End Sub
 
@@ -465,14 +465,14 @@ Public Class KPAMainForm
 
             Select Case mKPAGlobals.MainMode
 
-                Case KPAGlobals.KPAGlobals.MainModeEnumeration.NothingSelectedMode
+                Case Global.KPAGlobals.KPAGlobals.MainModeEnumeration.NothingSelectedMode
                     ' Every control in MainPanel is cast to Form, so adding a non-Form control
                     ' there makes each mode switch throw into the Catch below.
                     For Each Formular In Me.MainPanel.Controls
                         CType(Formular, System.Windows.Forms.Form).Visible = False
                     Next
 
-                Case KPAGlobals.KPAGlobals.MainModeEnumeration.FirmenbasisdossierMode
+                Case Global.KPAGlobals.KPAGlobals.MainModeEnumeration.FirmenbasisdossierMode
                     For Each Formular In Me.MainPanel.Controls
                         ' Screens are matched by full type name as a string. Renaming a child
                         ' form class or its namespace leaves that mode showing no screen,
@@ -484,7 +484,7 @@ Public Class KPAMainForm
                         End If
                     Next
 
-                Case KPAGlobals.KPAGlobals.MainModeEnumeration.MasterdossierMode
+                Case Global.KPAGlobals.KPAGlobals.MainModeEnumeration.MasterdossierMode
                     For Each Formular In Me.MainPanel.Controls
                         If Not Formular.GetType.ToString = "DraveRia.DraveRiaForm" Then
                             CType(Formular, System.Windows.Forms.Form).Visible = False
@@ -492,7 +492,7 @@ Public Class KPAMainForm
                             CType(Formular, System.Windows.Forms.Form).Visible = True
                         End If
                     Next
-                Case KPAGlobals.KPAGlobals.MainModeEnumeration.EditMasterdossierMode
+                Case Global.KPAGlobals.KPAGlobals.MainModeEnumeration.EditMasterdossierMode
                     For Each Formular In Me.MainPanel.Controls
                         If Not Formular.GetType.ToString = "DraveRia.KPAMasterdossierEditForm" Then
                             CType(Formular, System.Windows.Forms.Form).Visible = False
@@ -501,7 +501,7 @@ Public Class KPAMainForm
                         End If
                     Next
 
-                Case KPAGlobals.KPAGlobals.MainModeEnumeration.PraeparatMode
+                Case Global.KPAGlobals.KPAGlobals.MainModeEnumeration.PraeparatMode
                     For Each Formular In Me.MainPanel.Controls
                         If Not Formular.GetType.ToString = "SoldeNor.SoldeNorForm" Then
                             CType(Formular, System.Windows.Forms.Form).Visible = False
@@ -510,7 +510,7 @@ Public Class KPAMainForm
                         End If
                     Next
 
-                Case KPAGlobals.KPAGlobals.MainModeEnumeration.EditPraeparatMode
+                Case Global.KPAGlobals.KPAGlobals.MainModeEnumeration.EditPraeparatMode
                     For Each Formular In Me.MainPanel.Controls
                         If Not Formular.GetType.ToString = "SoldeNor.KPAPraeparateEditForm" Then
                             CType(Formular, System.Windows.Forms.Form).Visible = False
@@ -518,7 +518,7 @@ Public Class KPAMainForm
                             CType(Formular, System.Windows.Forms.Form).Visible = True
                         End If
                     Next
-                Case KPAGlobals.KPAGlobals.MainModeEnumeration.EditFirmenbasisdossierMode
+                Case Global.KPAGlobals.KPAGlobals.MainModeEnumeration.EditFirmenbasisdossierMode
                     For Each Formular In Me.MainPanel.Controls
                         If Not Formular.GetType.ToString = "KPAFirmenbasisDossierMain.KPAFirmenbasisdossierEditForm" Then
                             CType(Formular, System.Windows.Forms.Form).Visible = False
@@ -526,7 +526,7 @@ Public Class KPAMainForm
                             CType(Formular, System.Windows.Forms.Form).Visible = True
                         End If
                     Next
-                Case KPAGlobals.KPAGlobals.MainModeEnumeration.EditMasterdossierHinzufuegenMode
+                Case Global.KPAGlobals.KPAGlobals.MainModeEnumeration.EditMasterdossierHinzufuegenMode
                     For Each Formular In Me.MainPanel.Controls
                         If Not Formular.GetType.ToString = "SoldeNor.KPAMasterdossiersHinzufuegenForm" Then
                             CType(Formular, System.Windows.Forms.Form).Visible = False
@@ -545,10 +545,10 @@ Public Class KPAMainForm
             Select Case Me.KPAGlobals.MainMode
                 ' The main menu is enabled only in list modes. Edit modes disable it so the
                 ' user cannot switch screens in the middle of an edit.
-                Case KPAGlobals.KPAGlobals.MainModeEnumeration.NothingSelectedMode, _
-                    KPAGlobals.KPAGlobals.MainModeEnumeration.PraeparatMode, _
-                    KPAGlobals.KPAGlobals.MainModeEnumeration.MasterdossierMode, _
-                    KPAGlobals.KPAGlobals.MainModeEnumeration.FirmenbasisdossierMode
+                Case Global.KPAGlobals.KPAGlobals.MainModeEnumeration.NothingSelectedMode, _
+                    Global.KPAGlobals.KPAGlobals.MainModeEnumeration.PraeparatMode, _
+                    Global.KPAGlobals.KPAGlobals.MainModeEnumeration.MasterdossierMode, _
+                    Global.KPAGlobals.KPAGlobals.MainModeEnumeration.FirmenbasisdossierMode
 
                     Me.MainMenu.Enabled = True
                     Me.MainMenu.ForeColor = Color.Black
@@ -1186,22 +1186,22 @@ Public Class KPAMainForm
         Dim ThisMethod As String = "'" & mModuleName & "SetBindingManager'"
         Try
             Select Case Mode
-                Case KPAGlobals.KPAGlobals.MainModeEnumeration.EditMasterdossierMode
+                Case Global.KPAGlobals.KPAGlobals.MainModeEnumeration.EditMasterdossierMode
                     Me.mKPAMasterdossierEditForm.BM = BM
                     Me.mKPAMasterdossierEditForm.DoDataBindings()
-                Case KPAGlobals.KPAGlobals.MainModeEnumeration.EditFirmenbasisdossierMode
+                Case Global.KPAGlobals.KPAGlobals.MainModeEnumeration.EditFirmenbasisdossierMode
 
-                Case KPAGlobals.KPAGlobals.MainModeEnumeration.EditPraeparatMode
+                Case Global.KPAGlobals.KPAGlobals.MainModeEnumeration.EditPraeparatMode
 
-                Case KPAGlobals.KPAGlobals.MainModeEnumeration.EditMasterdossierHinzufuegenMode
+                Case Global.KPAGlobals.KPAGlobals.MainModeEnumeration.EditMasterdossierHinzufuegenMode
 
-                Case KPAGlobals.KPAGlobals.MainModeEnumeration.FirmenbasisdossierMode
+                Case Global.KPAGlobals.KPAGlobals.MainModeEnumeration.FirmenbasisdossierMode
 
-                Case KPAGlobals.KPAGlobals.MainModeEnumeration.MasterdossierMode
+                Case Global.KPAGlobals.KPAGlobals.MainModeEnumeration.MasterdossierMode
 
-                Case KPAGlobals.KPAGlobals.MainModeEnumeration.NothingSelectedMode
+                Case Global.KPAGlobals.KPAGlobals.MainModeEnumeration.NothingSelectedMode
 
-                Case KPAGlobals.KPAGlobals.MainModeEnumeration.PraeparatMode
+                Case Global.KPAGlobals.KPAGlobals.MainModeEnumeration.PraeparatMode
 
             End Select
         Catch excpt As Exception

@@ -1,4 +1,4 @@
-Imports MINEMEXMain.MINEMEXMainForm
+Imports KPAMain.KPAMainForm
 
 
 Module WelvoRia
@@ -6,13 +6,13 @@ Module WelvoRia
 #Region " Forms "
 
     Public MINEMEXSplashForm As MINEMEXSplashForm = New MINEMEXSplashForm
-    Private mMINEMEXMainForm As MINEMEXMain.MINEMEXMainForm
+    Private mMINEMEXMainForm As KPAMain.KPAMainForm
 
-    Public Property MINEMEXMainForm() As MINEMEXMain.MINEMEXMainForm
+    Public Property MINEMEXMainForm() As KPAMain.KPAMainForm
         Get
             MINEMEXMainForm = mMINEMEXMainForm
         End Get
-        Set(ByVal Value As MINEMEXMain.MINEMEXMainForm)
+        Set(ByVal Value As KPAMain.KPAMainForm)
             mMINEMEXMainForm = Value
         End Set
     End Property
@@ -53,14 +53,14 @@ Module WelvoRia
         Try
 
             ' create the MINEMEXMainForm
-            mMINEMEXMainForm = New MINEMEXMain.MINEMEXMainForm
+            mMINEMEXMainForm = New KPAMain.KPAMainForm
 
             ' add the version to the MINEMEXSplashForm
-            MINEMEXSplashForm.VersionLabel.Text = "v." & MINEMEXMainForm.MINEMEXGlobals.FensavoVersion
+            MINEMEXSplashForm.VersionLabel.Text = "v." & MINEMEXMainForm.KPAGlobals.FensavoVersion
             ' The UI thread is busy until start-up ends, so the label is repainted explicitly.
             MINEMEXSplashForm.VersionLabel.Refresh()
 
-            MINEMEXMainForm.MINEMEXGlobals.AdjustRoundingError = 0.000001
+            MINEMEXMainForm.KPAGlobals.AdjustRoundingError = 0.000001
 
             ' setup the Connection
             If Not MINEMEXMainForm.ZalteNia.CreateConnection() Then
@@ -132,10 +132,10 @@ Module WelvoRia
             End If
 
             ' get the version of the HAS
-            MINEMEXMainForm.MINEMEXGlobals.HASVersion = MINEMEXMainForm.ZalteNia.GetHASVersion()
+            MINEMEXMainForm.KPAGlobals.HASVersion = MINEMEXMainForm.ZalteNia.GetHASVersion()
 
             ' add some information to the Text of the MainForm
-            MINEMEXMainForm.Text = "Fensavo v." & MINEMEXMainForm.MINEMEXGlobals.FensavoVersion & ml_string(15, " (Stoffliste v. ") & MINEMEXMainForm.MINEMEXGlobals.HASVersion & ")"
+            MINEMEXMainForm.Text = "Fensavo v." & MINEMEXMainForm.KPAGlobals.FensavoVersion & ml_string(15, " (Stoffliste v. ") & MINEMEXMainForm.KPAGlobals.HASVersion & ")"
 
             ' this should format the kunden and stammdaten-form after restart
             MINEMEXMainForm.FormatForms()
