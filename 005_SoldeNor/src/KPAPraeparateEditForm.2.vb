@@ -431,7 +431,7 @@ Partial Public Class KPAPraeparateEditForm
         End Try
     End Sub
 
-    Private Sub TherapierichtungComboBox_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub TherapierichtungComboBox_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TherapierichtungComboBox.SelectedIndexChanged
         If PRP_ID <> Nothing Then
             GalenischeFormComboBox.DataBindings("SelectedValue").BindingManagerBase.EndCurrentEdit()
         End If

@@ -4,6 +4,10 @@ Imports ZalteNia
 Partial Public Class KPAPraeparateEditForm
     Inherits System.Windows.Forms.Form
 
+    ''' <summary>
+    ''' This grid is Public while every other control is Friend, so code outside the assembly
+    ''' can reach it, and narrowing it to Friend removes that access.
+    ''' </summary>
     Public WithEvents ZugeordneteMDGrid As System.Windows.Forms.DataGrid
 
 #Region " Global Vars on Form Level "

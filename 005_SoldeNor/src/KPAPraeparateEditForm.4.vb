@@ -9,35 +9,6 @@ Partial Public Class KPAPraeparateEditForm
 
 
 
-    Public Property ZalteNia() As Global.ZalteNia.ZalteNia
-        Get
-            Return mZalteNia
-        End Get
-        Set(ByVal Value As Global.ZalteNia.ZalteNia)
-            mZalteNia = Value
-        End Set
-    End Property
-
-    Public Property KPAGlobals() As Global.KPAGlobals.KPAGlobals
-
-
-    Public Property BindingManager As BindingManagerBase
-
-
-    Public Property PRP_ID As String
-
-
-    Public Property Einzelmittel As Boolean
-
-
-    Public Property NeuesPraeparat As Boolean
-
-    Public Property ReadOnlyModus As Boolean
-
-
-    Public Property PraeparatGespeichert As Boolean
-
-
     ''' <summary>
     ''' Adds a potency (single remedy) or a substance (combination) to the current product. A new
     ''' product must be saved first, and a single remedy's substance must fit the product's therapy

@@ -1,5 +1,7 @@
 Option Explicit On 
 
+#Region "Imports"
+
 Imports System.Windows.Forms
 Imports C1.Win.C1FlexGrid
 Imports KpaGlobals.KpaGlobals
@@ -7,6 +9,8 @@ Imports ZalteNia.ZalteNia
 Imports C1.Win.C1Input
 Imports FenroNo.KPAStoffEdit
 Imports System.Windows
+
+#End Region
 
 Partial Public Class KPAPraeparateEditForm
     Inherits System.Windows.Forms.Form
@@ -42,6 +46,12 @@ Partial Public Class KPAPraeparateEditForm
     ''' </summary>
     Private OldSelectedGalenicForm As Integer = -1
 
+#Region "Windows Form Designer generated code "
+
+    ''' <summary>
+    ''' Each control is declared WithEvents so handlers can bind to it with Handles clauses, and
+    ''' renaming a field means renaming every Handles clause that names it.
+    ''' </summary>
     Friend WithEvents PflanzenteilLabel As C1.Win.C1Input.C1Label
     Friend WithEvents ZwischenPanel1 As System.Windows.Forms.Panel
     Friend WithEvents SachbezeichnungTextBox As C1.Win.C1Input.C1TextBox
@@ -70,12 +80,20 @@ Partial Public Class KPAPraeparateEditForm
     Friend WithEvents GalenischeFormLabel As C1.Win.C1Input.C1Label
     Friend WithEvents FirmenbasisdossierLabel As C1.Win.C1Input.C1Label
     Friend WithEvents ZwischenPanel2 As System.Windows.Forms.Panel
+    ''' <summary>
+    ''' A Splitter resizes the control docked just before it in the docking order, so reordering
+    ''' the docked panels changes which panel this splitter moves.
+    ''' </summary>
     Friend WithEvents Splitter1 As System.Windows.Forms.Splitter
     Friend WithEvents MasterdossierMainPanel As System.Windows.Forms.Panel
     Friend WithEvents ZugeordneteMDMainPanel As System.Windows.Forms.Panel
     Friend WithEvents NotwendigeMDMainPanel As System.Windows.Forms.Panel
     Friend WithEvents ZugeordneteMDPanel As System.Windows.Forms.Panel
     Friend WithEvents NotwendigeMDPanel As System.Windows.Forms.Panel
+    ''' <summary>
+    ''' Like Splitter1, this splitter resizes whichever control is docked just before it, so the
+    ''' panel docking order has to stay as it is.
+    ''' </summary>
     Friend WithEvents Splitter2 As System.Windows.Forms.Splitter
     Friend WithEvents StoffMainPanel As System.Windows.Forms.Panel
     Friend WithEvents StoffPanel As System.Windows.Forms.Panel
@@ -104,6 +122,10 @@ Partial Public Class KPAPraeparateEditForm
     Friend WithEvents NotwendigeMDGrid As System.Windows.Forms.DataGrid
     Friend WithEvents GAFPraezVerfuegbarPanel As System.Windows.Forms.Panel
     Friend WithEvents Label1 As System.Windows.Forms.Label
+    ''' <summary>
+    ''' A DataGridTableStyle only takes effect when its MappingName matches the name of the list
+    ''' bound to the grid; otherwise the grid falls back to default columns.
+    ''' </summary>
     Friend WithEvents DataGridTableStyle1 As System.Windows.Forms.DataGridTableStyle
     Friend WithEvents DataGridTextBoxColumn1 As System.Windows.Forms.DataGridTextBoxColumn
     Friend WithEvents GAFVerfuegbarePraezGrid As System.Windows.Forms.DataGrid
@@ -122,6 +144,8 @@ Partial Public Class KPAPraeparateEditForm
     Friend WithEvents StoffHinzufuegenButtonPanel As System.Windows.Forms.Panel
     Friend WithEvents StoffEntfernenButtonPanel As System.Windows.Forms.Panel
     Friend WithEvents StoffBearbeitenButtonPanel As System.Windows.Forms.Panel
+
+#End Region
 
     Public Property ZalteNia() As ZalteNia.ZalteNia
 		Get

@@ -1439,7 +1439,7 @@ Public Class SoldeNorForm
                     Else
                         ' Validation comes first. Release is attempted only for rows that pass
                         ' validation, and a failed release goes to the error list.
-                        If ZalteNia.UeberpruefePraepart(PraeparateRow) = False Then
+                        If ZalteNia.UeberpruefePraepart(PraeparateRow, Nothing, Nothing, Nothing, False, Nothing) = False Then
                             ReDim Preserve arrPraeparatNOK(arrPraeparatNOK.Length)
                             arrPraeparatNOK(arrPraeparatNOK.Length - 1) = Sachbezeichnung
 
@@ -1541,7 +1541,7 @@ Public Class SoldeNorForm
                 End If
 
                 ' Update NotwendigeMD 
-                ZalteNia.UpdateNotwendigeMD(mZalteNia.MainDataSet.Tables("OFFLINE_PRP").Rows(BindingManager.Position))
+                ZalteNia.UpdateNotwendigeMD(mZalteNia.MainDataSet.Tables("OFFLINE_PRP").Rows(BindingManager.Position), Nothing, Nothing)
 
                 ' Change to edit form delegate invoke
                 KPAGlobals.EditPraeparatDelegateInvoked(IseinEinzelmittel, False, False, False)
@@ -1572,7 +1572,7 @@ Public Class SoldeNorForm
         End If
 
         ' Update NotwendigeMD
-        ZalteNia.UpdateNotwendigeMD(mZalteNia.MainDataSet.Tables("OFFLINE_PRP").Rows(BindingManager.Position))
+        ZalteNia.UpdateNotwendigeMD(mZalteNia.MainDataSet.Tables("OFFLINE_PRP").Rows(BindingManager.Position), Nothing, Nothing)
 
         Dim IsExported As Boolean
         If CType(mZalteNia.MainDataSet.Tables("OFFLINE_PRP").Rows(BindingManager.Position).Item("PST_ID"), Integer) = KPAGlobals.PSTID.IN_PREPARATION Then

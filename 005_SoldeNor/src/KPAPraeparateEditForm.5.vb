@@ -1,14 +1,12 @@
 Imports ZalteNia
-Imports MINEMEXGlobals
+Imports KPAGlobals
 
-Partial Public Class MINEMEXPraeparateEditForm
+Partial Public Class KPAPraeparateEditForm
 
   Inherits System.Windows.Forms.Form
 
 
 
-  Private mZalteNia As Global.ZalteNia.ZalteNia
-  Private mModuleName As String
 
 #Region "Formatierung der Grids"
 
@@ -634,8 +632,4 @@ Partial Public Class MINEMEXPraeparateEditForm
     End If
   End Sub
 
-
-  Friend WithEvents SachbezeichnungTextBox As C1.Win.C1Input.C1TextBox
-  Friend WithEvents TherapierichtungComboBox As System.Windows.Forms.ComboBox
-  Friend WithEvents StoffnameTextBox As C1.Win.C1Input.C1TextBox
 End Class

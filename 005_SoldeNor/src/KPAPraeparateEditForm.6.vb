@@ -1,21 +1,15 @@
 Imports System.ComponentModel
 Imports ZalteNia.ZalteNia
-Imports MINEMEXGlobals.MINEMEXGlobals
+Imports KPAGlobals.KPAGlobals
 Imports Microsoft.VisualBasic
 Imports System.Data
 Imports System.Data.SqlClient
 Imports System.Math
-Imports MINEMEXGlobals.MINEMEXStringManipulation
 Imports ZalteNia
 
-Partial Public Class MINEMEXPraeparateEditForm
+Partial Public Class KPAPraeparateEditForm
     Inherits System.Windows.Forms.Form
 
-    Private mMINEMEXGlobals As MINEMEXGlobals.MINEMEXGlobals
-
-    Friend WithEvents PflanzenteilLabel As C1.Win.C1Input.C1Label
-    Friend WithEvents PflanzenteilLabelDesc As C1.Win.C1Input.C1Label
-    Friend WithEvents StoffnamePanel As System.Windows.Forms.FlowLayoutPanel
 
     ''' <summary>
     ''' Returns True only when saving succeeded, and sets PraeparatGespeichert to the same value.
@@ -129,7 +123,7 @@ Partial Public Class MINEMEXPraeparateEditForm
             ' This runs for a new preparation even when saving failed, because it sits outside the
             ' success branch.
             If NeuesPraeparat Then
-                mMINEMEXGlobals.FormatPraeparatMainFormDelegateInvoked.Invoke(False, True)
+                mKPAGlobals.FormatPraeparatMainFormDelegateInvoked.Invoke(False, True)
             End If
 
         Catch ex As Exception
@@ -428,7 +422,7 @@ Partial Public Class MINEMEXPraeparateEditForm
         Dim bChanged As Boolean = False
 
         ' Reacts only in the Stoffe main mode, and all errors are swallowed.
-        If MINEMEXGlobals.MainMode = MainModeEnumeration.Stoffe Then
+        If KPAGlobals.MainMode = MainModeEnumeration.Stoffe Then
             Try
 
                 thrId = CType(TherapierichtungComboBox.SelectedValue, Integer)

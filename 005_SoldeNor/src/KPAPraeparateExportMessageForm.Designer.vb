@@ -1,5 +1,5 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
-Partial Class MINEMEXPraeparateExportMessageForm
+Partial Class KPAPraeparateExportMessageForm
     Inherits System.Windows.Forms.Form
 
     'Form overrides dispose to clean up the component list.
@@ -22,7 +22,7 @@ Partial Class MINEMEXPraeparateExportMessageForm
     Friend WithEvents CopyClipboardButton As System.Windows.Forms.Button
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Dim resources As System.Resources.ResourceManager = New System.Resources.ResourceManager(GetType(MINEMEXPraeparateExportMessageForm))
+        Dim resources As System.Resources.ResourceManager = New System.Resources.ResourceManager(GetType(KPAPraeparateExportMessageForm))
         Me.MessageTextBox = New C1.Win.C1Input.C1TextBox
         Me.SchliessenButton = New System.Windows.Forms.Button
         Me.CopyClipboardButton = New System.Windows.Forms.Button
@@ -181,7 +181,7 @@ Partial Class MINEMEXPraeparateExportMessageForm
         Me.CopyClipboardButton.TextAlign = CType(resources.GetObject("CopyClipboardButton.TextAlign"), System.Drawing.ContentAlignment)
         Me.CopyClipboardButton.Visible = CType(resources.GetObject("CopyClipboardButton.Visible"), Boolean)
         '
-        'MINEMEXPraeparateExportMessageForm
+        'KPAPraeparateExportMessageForm
         '
         Me.AccessibleDescription = resources.GetString("$this.AccessibleDescription")
         Me.AccessibleName = resources.GetString("$this.AccessibleName")
@@ -202,7 +202,7 @@ Partial Class MINEMEXPraeparateExportMessageForm
         Me.Location = CType(resources.GetObject("$this.Location"), System.Drawing.Point)
         Me.MaximumSize = CType(resources.GetObject("$this.MaximumSize"), System.Drawing.Size)
         Me.MinimumSize = CType(resources.GetObject("$this.MinimumSize"), System.Drawing.Size)
-        Me.Name = "MINEMEXPraeparateExportMessageForm"
+        Me.Name = "KPAPraeparateExportMessageForm"
         Me.RightToLeft = CType(resources.GetObject("$this.RightToLeft"), System.Windows.Forms.RightToLeft)
         Me.ShowInTaskbar = False
         Me.StartPosition = CType(resources.GetObject("$this.StartPosition"), System.Windows.Forms.FormStartPosition)

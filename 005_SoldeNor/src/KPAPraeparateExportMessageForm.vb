@@ -1,9 +1,9 @@
 Option Strict On
 Option Explicit On
 
-Public Class MINEMEXPraeparateExportMessageForm
+Public Class KPAPraeparateExportMessageForm
 
-    Private mModuleName As String = "SoldeNor.MINEMEXPraeparateExportMessageForm."
+    Private mModuleName As String = "SoldeNor.KPAPraeparateExportMessageForm."
 
     ''' <summary>
     ''' DialogResult Cancel on this button also closes a modal dialog after copying.
