@@ -591,7 +591,7 @@ Public Class FensavoDBUpdater
       ' Runs only after all six tables are in MainDataSet, because it copies every table present
       ' at that moment.
       If Not FillInsertDataSet() Then
-				Return True
+				Return False
 			End If
     Catch Exc As Exception
       Err = True

@@ -33,9 +33,9 @@ Module MainModule
         Dim myArgsDisplay As String
 
         Try
-            ' Splitting the whole command line on "/" makes element 0 the executable part, so
+            ' Splitting the arguments (without the program's path) on "/" leaves element 0 empty, so
             ' neither path may contain a slash.
-            myArgs = Split(System.Environment.CommandLine, "/")
+            myArgs = Split(Command(), "/")
 
             ' Exactly two slash-separated arguments are required: the settings file, then the new
             ' database.
