@@ -43,6 +43,12 @@ namespace System.Data.OleDb
             Offen = null;
         }
 
+        protected override void Dispose(bool disposing)
+        {
+            if (disposing) Close();
+            base.Dispose(disposing);
+        }
+
         public new OleDbTransaction BeginTransaction() => (OleDbTransaction)BeginDbTransaction(IsolationLevel.Unspecified);
 
         protected override DbTransaction BeginDbTransaction(IsolationLevel isolationLevel)
