@@ -15,11 +15,14 @@ Public Module Programmordner
         Throw New DirectoryNotFoundException("bin/ wurde nicht gefunden")
     End Function
 
-    ''' <summary>Ein neuer temporärer Ordner mit allen Dateien aus bin/ (ohne Unterordner).</summary>
+    ''' <summary>Ein neuer temporärer Ordner mit den Programmdateien aus bin/ (ohne Einstellungen und Datenbanken).</summary>
     Public Function NeuerProgrammordner() As String
         Dim Ziel As String = Path.Combine(Path.GetTempPath(), "fensavo-test-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(Ziel)
         For Each Datei As String In Directory.GetFiles(BinOrdner())
+            If Path.GetFileName(Datei).StartsWith("KPAOfflineIni.", StringComparison.OrdinalIgnoreCase) OrElse
+               Path.GetFileName(Datei).StartsWith("KPAOfflineIni_old", StringComparison.OrdinalIgnoreCase) OrElse
+               Datei.EndsWith(".mdb", StringComparison.OrdinalIgnoreCase) Then Continue For
             File.Copy(Datei, Path.Combine(Ziel, Path.GetFileName(Datei)))
         Next
         Return Ziel
