@@ -146,6 +146,7 @@ namespace FarPoint.Win.Spread
 
         internal void CheckLeftColumn()
         {
+            if (horizontalPolicy == ScrollBarPolicy.Never) return;
             int offset = grid.HorizontalScrollingOffset, x = 0, left = leftColumn;
             for (int i = 0; i < grid.ColumnCount; i++)
             {
@@ -493,7 +494,12 @@ namespace FarPoint.Win.Spread
         {
             base.OnCellFormatting(e);
             SheetView sheet = Sheet;
-            if (sheet == null || e.RowIndex < 0 || sheet.OperationMode == OperationMode.Normal) return;
+            if (sheet == null || e.RowIndex < 0 || e.ColumnIndex >= sheet.ColumnList.Count) return;
+            if (sheet.OperationMode == OperationMode.Normal)
+            {
+                if (sheet.ColumnList[e.ColumnIndex].Locked) e.CellStyle.SelectionBackColor = e.CellStyle.BackColor;
+                return;
+            }
             if (sheet.Selection.Contains(e.RowIndex, e.ColumnIndex))
             {
                 e.CellStyle.BackColor = SystemColors.Highlight;
@@ -534,16 +540,19 @@ namespace FarPoint.Win.Spread
             if (Syncing == 0 && !pressing && CurrentCell != null) spread.OnCurrentCellMoved(CurrentCell.RowIndex, CurrentCell.ColumnIndex);
         }
 
-        protected override void OnCellClick(DataGridViewCellEventArgs e)
+        // Clicks are taken from the mouse events (Mono's grid raises no CellDoubleClick).
+        protected override void OnMouseClick(MouseEventArgs e)
         {
-            base.OnCellClick(e);
-            spread.OnCellClicked(e.RowIndex, false);
+            base.OnMouseClick(e);
+            HitTestInfo hit = HitTest(e.X, e.Y);
+            if (hit.Type == DataGridViewHitTestType.Cell || hit.Type == DataGridViewHitTestType.ColumnHeader) spread.OnCellClicked(hit.RowIndex, false);
         }
 
-        protected override void OnCellDoubleClick(DataGridViewCellEventArgs e)
+        protected override void OnMouseDoubleClick(MouseEventArgs e)
         {
-            base.OnCellDoubleClick(e);
-            spread.OnCellClicked(e.RowIndex, true);
+            base.OnMouseDoubleClick(e);
+            HitTestInfo hit = HitTest(e.X, e.Y);
+            if (hit.Type == DataGridViewHitTestType.Cell || hit.Type == DataGridViewHitTestType.ColumnHeader) spread.OnCellClicked(hit.RowIndex, true);
         }
 
         protected override void OnColumnHeaderMouseClick(DataGridViewCellMouseEventArgs e)
@@ -561,7 +570,8 @@ namespace FarPoint.Win.Spread
         protected override void OnScroll(ScrollEventArgs e)
         {
             base.OnScroll(e);
-            if (e.ScrollOrientation == ScrollOrientation.HorizontalScroll) spread.CheckLeftColumn();
+            // Checked after the scroll has been applied (Mono raises Scroll before it moves the offset).
+            if (e.ScrollOrientation == ScrollOrientation.HorizontalScroll && IsHandleCreated) BeginInvoke((Action)spread.CheckLeftColumn);
         }
 
         protected override void OnCellBeginEdit(DataGridViewCellCancelEventArgs e)

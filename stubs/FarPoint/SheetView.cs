@@ -131,7 +131,7 @@ namespace FarPoint.Win.Spread
         }
 
         /// <summary>
-        /// Binds through the owner's BindingContext (the form's), so the sheet shares the CurrencyManager that the
+        /// Binds through the form's BindingContext, so the sheet shares the CurrencyManager that the
         /// form gets for the same source and member. A DataSet needs a table name as member; other sources ignore it.
         /// </summary>
         void Bind()
@@ -148,7 +148,9 @@ namespace FarPoint.Win.Spread
             else member = "";
             if (source != null)
             {
-                BindingContext context = Owner?.BindingContext ?? (ownContext ?? (ownContext = new BindingContext()));
+                // The form's own context, as its code gets it with Me.BindingContext (Mono keeps a stale copy in
+                // child controls after the form's context has been replaced).
+                BindingContext context = Owner?.FindForm()?.BindingContext ?? Owner?.BindingContext ?? (ownContext ?? (ownContext = new BindingContext()));
                 manager = context[source, member] as CurrencyManager;
             }
             if (manager != null)
@@ -207,7 +209,7 @@ namespace FarPoint.Win.Spread
                     ResetRows(true);
                     break;
             }
-            if (activeRow >= view.Count) activeRow = view.Count - 1;
+            activeRow = manager.Count > 0 ? ViewRowOf(manager.Position) : -1;
             Owner?.OnRowsChanged(this);
         }
 
