@@ -57,10 +57,10 @@ Partial Public Class ZalteNia
             Dim ExportTime As Date = Now
             For Each PraeparatstatusRow As DataRow In MainDataSet.Tables("OFFLINE_PRP").Rows
                 Dim aktStatus As PraeparatStatusEnumeration = CInt(PraeparatstatusRow("PST_ID"))
-                ' Only new or already exported rows are stamped. Rows in any other status keep
+                ' Only released or already exported rows are stamped. Rows in any other status keep
                 ' their dates and status.
-                If aktStatus = PraeparatStatusEnumeration.Neu Or aktStatus = PraeparatStatusEnumeration.Exportiert Then
-                    If aktStatus = PraeparatStatusEnumeration.Neu Then
+                If aktStatus = PraeparatStatusEnumeration.FreigabeWarten Or aktStatus = PraeparatStatusEnumeration.Exportiert Then
+                    If aktStatus = PraeparatStatusEnumeration.FreigabeWarten Then
                         PraeparatstatusRow("PRP_FIRST_EXPORTED") = ExportTime
                         PraeparatstatusRow("PST_ID") = PraeparatStatusEnumeration.Exportiert
                         PraeparatstatusRow("PST_NAME") = GetPraeparatStatusName(PraeparatStatusEnumeration.Exportiert)
@@ -70,8 +70,8 @@ Partial Public Class ZalteNia
             Next
             For Each MasterdossierstatusRow As DataRow In MainDataSet.Tables("OFFLINE_MDO").Rows
                 Dim aktstatus As MasterdossierStatusEnumeration = CInt(MasterdossierstatusRow("MDS_ID"))
-                If aktstatus = MasterdossierStatusEnumeration.Neu Or aktstatus = MasterdossierStatusEnumeration.Exportiert Then
-                    If aktstatus = MasterdossierStatusEnumeration.Neu Then
+                If aktstatus = MasterdossierStatusEnumeration.Freigegeben Or aktstatus = MasterdossierStatusEnumeration.Exportiert Then
+                    If aktstatus = MasterdossierStatusEnumeration.Freigegeben Then
                         MasterdossierstatusRow("MDO_FIRST_EXPORTED") = ExportTime
                         MasterdossierstatusRow("MDS_ID") = MasterdossierStatusEnumeration.Exportiert
                         MasterdossierstatusRow("MDS_NAME") = GetMDOStatusName(MasterdossierStatusEnumeration.Exportiert)

@@ -1,5 +1,5 @@
 Imports System.Data.OleDb
-Imports MINEMEXGlobals.MINEMEXGlobals
+Imports KPAGlobals.KPAGlobals
 Imports System.Data.OracleClient
 Imports System.Windows.Forms
 

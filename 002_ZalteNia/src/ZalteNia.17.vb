@@ -1,7 +1,7 @@
 Option Strict Off
 Option Explicit On 
 
-Imports MINEMEXGlobals.MINEMEXGlobals
+Imports KPAGlobals.KPAGlobals
 Imports System
 
 Imports System.Data.OleDb
@@ -82,14 +82,14 @@ Partial Public Class ZalteNia
 
         Catch ex As Exception
             GetEffektiveStoffKonzentration = Double.NaN
-            POT_ID = MINEMEXGlobals.PotenzierungsartEnumeration.ppm
+            POT_ID = KPAGlobals.PotenzierungsartEnumeration.ppm
             POT_HOEHE = 9999999
             MessageBox.Show(ml_string(3, "Unerwarteter Fehler in ") & ErrMsg & vbNewLine & ex.Message, _
                  ml_string(4, "Fehler!"), MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
-        If POT_ID = MINEMEXGlobals.PotenzierungsartEnumeration.unknown Then
-            POT_ID = MINEMEXGlobals.PotenzierungsartEnumeration.ppm
+        If POT_ID = KPAGlobals.PotenzierungsartEnumeration.unknown Then
+            POT_ID = KPAGlobals.PotenzierungsartEnumeration.ppm
             POT_HOEHE = 9999999
 
         End If

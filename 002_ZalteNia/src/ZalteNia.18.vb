@@ -8,6 +8,9 @@ Partial Public Class ZalteNia
     Enum DBTypeEnumeration
         OracleDB = 0
         AccessDB = 1
+        Oracle = 0
+        Access = 1
+        ODBC = 0
     End Enum
 
     ' Einstellung, welcher DB-Provider verwendet wird
@@ -19,6 +22,11 @@ Partial Public Class ZalteNia
         ZULAESSIG = 1
         NICHTZULAESSIG = 2
         MDERFORDERLICH = 3
+        FEHLER = KEINERGEBNIS
+        none = KEINERGEBNIS
+        Normal = ZULAESSIG
+        UeberMasterdossier = MDERFORDERLICH
+        UeberVerbot = NICHTZULAESSIG
     End Enum
 
 #Region "ChangeStammdaten"

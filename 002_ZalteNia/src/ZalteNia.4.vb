@@ -35,7 +35,7 @@ Partial Public Class ZalteNia
           paramLanguage = AccAdapter.SelectCommand.Parameters.Add("@MDS_LANGUAGE_ID", OleDbType.VarChar)
           ' Concatenating with "" turns a Nothing language code into a String, so the parameter
           ' always holds a String when the command runs.
-          paramLanguage.Value = MINEMEXGlobals.SprachCode & ""
+          paramLanguage.Value = KPAGlobals.SprachCode & ""
           'Create the InsertCommand
           AccAdapter.InsertCommand = New OleDbCommand
           AccAdapter.InsertCommand.Connection = AccessConnection
@@ -195,7 +195,7 @@ Partial Public Class ZalteNia
           ' current language code.
           AccAdapter.SelectCommand.CommandText = "SELECT MDT_ID, MDT_NAME, MDT_LANGUAGE_ID from V_MD_TYP where MDT_LANGUAGE_ID = @MDT_LANGUAGE_ID"
           paramLanguage = AccAdapter.SelectCommand.Parameters.Add("@MDT_LANGUAGE_ID", OleDbType.VarChar)
-          paramLanguage.Value = MINEMEXGlobals.SprachCode & ""
+          paramLanguage.Value = KPAGlobals.SprachCode & ""
 
           mMasterdossierArtAdapter = AccAdapter
         Case DBTypeEnumeration.OracleDB
@@ -235,7 +235,7 @@ Partial Public Class ZalteNia
           ' MDS_LANGUAGE_ID comes back as an extra column.
           AccAdapter.SelectCommand.CommandText = "SELECT MDS_ID, MDS_NAME, MDS_LANGUAGE_ID from V_MDO_STATUS where MDS_LANGUAGE_ID = @MDS_LANGUAGE_ID"
           paramLanguage = AccAdapter.SelectCommand.Parameters.Add("@MDS_LANGUAGE_ID", OleDbType.VarChar)
-          paramLanguage.Value = MINEMEXGlobals.SprachCode & ""
+          paramLanguage.Value = KPAGlobals.SprachCode & ""
 
           mMasterdossierStatusAdapter = AccAdapter
         Case DBTypeEnumeration.OracleDB
