@@ -5,7 +5,7 @@ Public Class DraveRiaForm
   Inherits System.Windows.Forms.Form
 
   Private mZalteNia As ZalteNia.ZalteNia
-  Private mMINEMEXGlobals As MINEMEXGlobals.MINEMEXGlobals
+  Private mMINEMEXGlobals As KPAGlobals.KPAGlobals
   Private mBindingManager As BindingManagerBase
   ''' <summary>
   ''' Between the two sort events, FPSelectionModel holds view rows and FPSelectionModel2 holds
@@ -18,8 +18,8 @@ Public Class DraveRiaForm
   ''' Prefix of the method name shown in error messages.
   ''' </summary>
   Private mModuleName As String = "MINEMEXMasterdossierMain.MINEMEXMasterdossierMainForm."
-  Public Property MINEMEXGlobals() As MINEMEXGlobals.MINEMEXGlobals
-    Set(Value As MINEMEXGlobals.MINEMEXGlobals)
+  Public Property MINEMEXGlobals() As KPAGlobals.KPAGlobals
+    Set(Value As KPAGlobals.KPAGlobals)
       mMINEMEXGlobals = Value
     End Set
     Get
@@ -54,7 +54,7 @@ Public Class DraveRiaForm
   ''' <summary>
   ''' BindingManager is not set here and must still be assigned before Load.
   ''' </summary>
-  Public Sub New(ByVal ZalteNia As ZalteNia.ZalteNia, ByVal MINEMEXGlobals As MINEMEXGlobals.MINEMEXGlobals)
+  Public Sub New(ByVal ZalteNia As ZalteNia.ZalteNia, ByVal MINEMEXGlobals As KPAGlobals.KPAGlobals)
     Me.New()
     Me.ZalteNia = ZalteNia
     Me.MINEMEXGlobals = MINEMEXGlobals
@@ -128,7 +128,7 @@ Public Class DraveRiaForm
     NewRow = Me.ZalteNia.MainDataSet.Tables("OFFLINE_MDO").NewRow
     NewRow.BeginEdit()
     Me.ZalteNia.MainDataSet.Tables("OFFLINE_MDO").Rows.Add(NewRow)
-    NewRow("MDO_ID") = Me.mMINEMEXGlobals.MINEMEXEncryption.CreateGUID
+    NewRow("MDO_ID") = Me.mMINEMEXGlobals.KPAEncryption.CreateGUID
     ' MDS_ID 0 is the value FreigebenButton_Click requires, so a new row can be released.
     NewRow("MDS_ID") = 0
 
@@ -151,13 +151,13 @@ Public Class DraveRiaForm
 
     ' The manager is cleared with Nothing first and then set to this form's manager; keep both
     ' calls in this order.
-    Me.MINEMEXGlobals.SetBindingManagerDelegateInvoked(Nothing, Global.MINEMEXGlobals.MINEMEXGlobals.MainModeEnumeration.Details)
-    Me.MINEMEXGlobals.SetBindingManagerDelegateInvoked(Me.BindingManager, Global.MINEMEXGlobals.MINEMEXGlobals.MainModeEnumeration.Details)
+    Me.MINEMEXGlobals.SetBindingManagerDelegateInvoked(Nothing, Global.KPAGlobals.KPAGlobals.MainModeEnumeration.Details)
+    Me.MINEMEXGlobals.SetBindingManagerDelegateInvoked(Me.BindingManager, Global.KPAGlobals.KPAGlobals.MainModeEnumeration.Details)
 
     ' Same argument order as in MasterdossierBearbeiten: a new row is passed as not used and in
     ' new status.
     Me.MINEMEXGlobals.EditMasterdossierDelegateInvoked(True, False, True)
-    Me.MINEMEXGlobals.MainMode = Global.MINEMEXGlobals.MINEMEXGlobals.MainModeEnumeration.Details
+    Me.MINEMEXGlobals.MainMode = Global.KPAGlobals.KPAGlobals.MainModeEnumeration.Details
   End Sub
 
   Private Sub LoeschenButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LoeschenButton.Click
@@ -524,7 +524,7 @@ Public Class DraveRiaForm
         ' Opens an edit on the row before switching to the details view.
         CType(Me.BindingManager.Current, DataRowView).Row.BeginEdit()
         Me.mMINEMEXGlobals.EditMasterdossierDelegateInvoked(False, MDO_Verwendet, MDO_IstNeuStatus)
-        Me.mMINEMEXGlobals.MainMode = Global.MINEMEXGlobals.MINEMEXGlobals.MainModeEnumeration.Details
+        Me.mMINEMEXGlobals.MainMode = Global.KPAGlobals.KPAGlobals.MainModeEnumeration.Details
       Else
         MessageBox.Show(MLString.ml_string(44, "Dieses Masterdossier kann nicht bearbeitet werden!"),
                         MLString.ml_string(33, "Hinweis"), MessageBoxButtons.OK, MessageBoxIcon.Information)

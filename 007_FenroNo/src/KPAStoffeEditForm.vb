@@ -1066,7 +1066,7 @@ Public Class KPAStoffeEditForm
                 SpezifischePotenzhoeheLabel.Text = MLString.ml_string(23, "Tiefste Potenz")
             Else
                 Me.PotenzhoeheLabel.Text = MLString.ml_string(33, "Potenzhöhe")
-                SpezifischePotenzhoeheLabel.Text = MLString.ml_string(23, "Potenzhöhe")
+                SpezifischePotenzhoeheLabel.Text = MLString.ml_string(33, "Potenzhöhe")
             End If
 
 

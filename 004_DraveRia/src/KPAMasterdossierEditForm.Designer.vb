@@ -1,5 +1,5 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
-Partial Class MINEMEXMasterdossierEditForm
+Partial Class KPAMasterdossierEditForm
     Inherits System.Windows.Forms.Form
 
     'Das Formular überschreibt den Löschvorgang, um die Komponentenliste zu bereinigen.
@@ -19,7 +19,7 @@ Partial Class MINEMEXMasterdossierEditForm
     'Das Bearbeiten mit dem Code-Editor ist nicht möglich.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Dim resources As System.Resources.ResourceManager = New System.Resources.ResourceManager(GetType(MINEMEXMasterdossierEditForm))
+        Dim resources As System.Resources.ResourceManager = New System.Resources.ResourceManager(GetType(KPAMasterdossierEditForm))
         Me.MainPanel = New System.Windows.Forms.Panel()
         Me.DataPanel = New System.Windows.Forms.Panel()
         Me.MasterdossierArtComboBox = New System.Windows.Forms.ComboBox()

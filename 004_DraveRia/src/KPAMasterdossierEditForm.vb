@@ -1,7 +1,7 @@
 #Region "Imports"
 
 Imports ZalteNia
-Imports MINEMEXGlobals
+Imports KPAGlobals
 
 #End Region
 
@@ -9,13 +9,13 @@ Imports MINEMEXGlobals
 ''' Edit window for a single row of OFFLINE_MDO. The caller sets BM and the flags before calling
 ''' DoDataBindings and FormatForm.
 ''' </summary>
-Public Class MINEMEXMasterdossierEditForm
+Public Class KPAMasterdossierEditForm
     Inherits System.Windows.Forms.Form
 
 #Region "Properties"
 
     Private mZalteNia As ZalteNia.ZalteNia
-    Private mMINEMEXGlobals As MINEMEXGlobals.MINEMEXGlobals
+    Private mMINEMEXGlobals As KPAGlobals.KPAGlobals
 
     Private mNeuesMDO As Boolean
     Private mInVerwendung As Boolean
@@ -78,11 +78,11 @@ Public Class MINEMEXMasterdossierEditForm
         End Set
     End Property
 
-    Public Property MINEMEXGlobals() As MINEMEXGlobals.MINEMEXGlobals
+    Public Property MINEMEXGlobals() As KPAGlobals.KPAGlobals
         Get
             Return mMINEMEXGlobals
         End Get
-        Set(ByVal Value As MINEMEXGlobals.MINEMEXGlobals)
+        Set(ByVal Value As KPAGlobals.KPAGlobals)
             mMINEMEXGlobals = Value
         End Set
     End Property
@@ -110,7 +110,7 @@ Public Class MINEMEXMasterdossierEditForm
     ''' without checks.
     ''' </summary>
     Public Sub New(ByVal ZalteNia As ZalteNia.ZalteNia, _
-                   ByVal MINEMEXGlobals As MINEMEXGlobals.MINEMEXGlobals)
+                   ByVal MINEMEXGlobals As KPAGlobals.KPAGlobals)
         Me.New()
         Me.ZalteNia = ZalteNia
         Me.MINEMEXGlobals = MINEMEXGlobals
