@@ -633,21 +633,21 @@ Public Class KPAMainForm
             ' missing entry, throws and stops startup through the constructor.
             Select Case KPAXMLIni.GetInIValue("DBVerbindung", "DatenbankTyp")
                 Case "Oracle"
-                    Me.ZalteNia.DBType = ZalteNia.ZalteNia.DBTypeEnumeration.Oracle
+                    Me.ZalteNia.DBType = Global.ZalteNia.ZalteNia.DBTypeEnumeration.Oracle
                 Case "Access"
-                    Me.ZalteNia.DBType = ZalteNia.ZalteNia.DBTypeEnumeration.Access
+                    Me.ZalteNia.DBType = Global.ZalteNia.ZalteNia.DBTypeEnumeration.Access
                 Case Else
                     Throw New Exception(MLString.ml_string(22, "Kein gültiger Datenbanktyp (Access oder Oracle) in ini-File eingetragen!"))
             End Select
 
             Select Case Me.ZalteNia.DBType
-                Case ZalteNia.ZalteNia.DBTypeEnumeration.Oracle
+                Case Global.ZalteNia.ZalteNia.DBTypeEnumeration.Oracle
                     Me.ZalteNia.OracleDB = KPAXMLIni.GetInIValue("DBVerbindung", "OracleDB")
                     Me.ZalteNia.OracleUsername = KPAXMLIni.GetInIValue("DBVerbindung", "OracleUsername")
                     Me.ZalteNia.OraclePassword = KPAXMLIni.GetInIValue("DBVerbindung", "OraclePassword")
                 ' In VB an empty string equals Nothing, so both a missing and an empty
                 ' AccessDBPfad fall back to the .mdb file next to the executable.
-                Case ZalteNia.ZalteNia.DBTypeEnumeration.Access
+                Case Global.ZalteNia.ZalteNia.DBTypeEnumeration.Access
                     'Try to read the desired access db path from the ini file
                     Me.ZalteNia.AccessDBPath = KPAXMLIni.GetInIValue("DBVerbindung", "AccessDBPfad")
 
@@ -967,7 +967,7 @@ Public Class KPAMainForm
             Dim transaction As Object
             ' Opens the connection and transaction of the configured database type; the same
             ' type decides commit and rollback below.
-            If Me.ZalteNia.DBType = ZalteNia.ZalteNia.DBTypeEnumeration.Access Then
+            If Me.ZalteNia.DBType = Global.ZalteNia.ZalteNia.DBTypeEnumeration.Access Then
                 mZalteNia.AccessConnection.Open()
                 AccessTransaction = Me.ZalteNia.AccessConnection.BeginTransaction
                 transaction = AccessTransaction
@@ -1002,9 +1002,9 @@ Public Class KPAMainForm
             ' Committed only after the file is closed, so a failed write leaves the database
             ' unchanged.
             Select Case Me.ZalteNia.DBType
-                Case ZalteNia.ZalteNia.DBTypeEnumeration.Oracle
+                Case Global.ZalteNia.ZalteNia.DBTypeEnumeration.Oracle
                     OraTransaction.Commit()
-                Case ZalteNia.ZalteNia.DBTypeEnumeration.Access
+                Case Global.ZalteNia.ZalteNia.DBTypeEnumeration.Access
                     AccessTransaction.Commit()
             End Select
 
@@ -1019,9 +1019,9 @@ Public Class KPAMainForm
             ' RejectChanges drops every in-memory edit to OFFLINE_PRP and OFFLINE_MDO since
             ' their last AcceptChanges, not only edits made by the export.
             Select Case Me.ZalteNia.DBType
-                Case ZalteNia.ZalteNia.DBTypeEnumeration.Oracle
+                Case Global.ZalteNia.ZalteNia.DBTypeEnumeration.Oracle
                     OraTransaction.Rollback()
-                Case ZalteNia.ZalteNia.DBTypeEnumeration.Access
+                Case Global.ZalteNia.ZalteNia.DBTypeEnumeration.Access
                     AccessTransaction.Rollback()
             End Select
             'Änderungen verwerfen bei Fehler
@@ -1033,12 +1033,12 @@ Public Class KPAMainForm
             ' Closes only a connection that is open, so the Finally block also works when
             ' opening failed.
             Select Case Me.ZalteNia.DBType
-                Case ZalteNia.ZalteNia.DBTypeEnumeration.Oracle
+                Case Global.ZalteNia.ZalteNia.DBTypeEnumeration.Oracle
                     If Me.ZalteNia.OracleConnection.State = ConnectionState.Open Then
                         Me.ZalteNia.OracleConnection.Close()
                     End If
 
-                Case ZalteNia.ZalteNia.DBTypeEnumeration.Access
+                Case Global.ZalteNia.ZalteNia.DBTypeEnumeration.Access
                     If Me.ZalteNia.AccessConnection.State = ConnectionState.Open Then
                         Me.ZalteNia.AccessConnection.Close()
                     End If
