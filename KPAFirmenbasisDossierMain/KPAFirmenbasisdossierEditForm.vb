@@ -98,7 +98,13 @@ Public Class KPAFirmenbasisdossierEditForm
         If FBDEingabenPruefen() Then
             Dim dRow As DataRow = CType(mBindingManager.Current, DataRowView).Row
 
-            ' Pushes the values of the bound controls into the current row.
+            ' Writes the values of the bound controls into the current row; EndCurrentEdit alone
+            ' does not do so under Mono.
+            For Each Box As Control In Me.DataPanel.Controls
+                For Each Bindung As Binding In Box.DataBindings
+                    Bindung.WriteValue()
+                Next
+            Next
             mBindingManager.EndCurrentEdit()
             dRow.EndEdit()
 
