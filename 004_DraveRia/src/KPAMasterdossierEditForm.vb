@@ -224,17 +224,17 @@ Public Class KPAMasterdossierEditForm
             ' Bindings are cleared first so that calling this method again does not bind the same
             ' property twice.
             Me.FBDComboBox.DataBindings.Clear()
-            Me.FBDComboBox.DataSource = Me.mZalteNia.MainDataSet
-            Me.FBDComboBox.DisplayMember = "OFFLINE_FBD.FBD_NUMMER"
-            Me.FBDComboBox.ValueMember = "OFFLINE_FBD.FBD_ID"
+            Me.FBDComboBox.DataSource = Me.mZalteNia.MainDataSet.Tables("OFFLINE_FBD")
+            Me.FBDComboBox.DisplayMember = "FBD_NUMMER"
+            Me.FBDComboBox.ValueMember = "FBD_ID"
             ' The controls use the data set with "OFFLINE_MDO." paths, so they share one binding
             ' manager and follow the same current row.
             Me.FBDComboBox.DataBindings.Add("SelectedValue", Me.mZalteNia.MainDataSet, "OFFLINE_MDO.FBD_ID")
 
             Me.MasterdossierArtComboBox.DataBindings.Clear()
-            Me.MasterdossierArtComboBox.DataSource = Me.mZalteNia.MainDataSet
-            Me.MasterdossierArtComboBox.DisplayMember = "MD_TYP.MDT_NAME"
-            Me.MasterdossierArtComboBox.ValueMember = "MD_TYP.MDT_ID"
+            Me.MasterdossierArtComboBox.DataSource = Me.mZalteNia.MainDataSet.Tables("MD_TYP")
+            Me.MasterdossierArtComboBox.DisplayMember = "MDT_NAME"
+            Me.MasterdossierArtComboBox.ValueMember = "MDT_ID"
             Me.MasterdossierArtComboBox.DataBindings.Add("SelectedValue", Me.mZalteNia.MainDataSet, "OFFLINE_MDO.MDT_ID")
 
             Me.MasterdossierTextBox.DataBindings.Clear()
