@@ -4,8 +4,8 @@
 ''' </summary>
 Public Module Fensavo
 
-    Public Function Gestartet(ByVal DBPfad As String) As ZalteNia
-        Dim Daten As ZalteNia = Eingestellt(DBPfad)
+    Public Function Gestartet(ByVal DBPfad As String) As Global.ZalteNia.ZalteNia
+        Dim Daten As Global.ZalteNia.ZalteNia = Eingestellt(DBPfad)
         Assert.True(Daten.CreateConnection())
         Assert.True(Daten.TestDBConnection())
         Assert.True(Daten.CreateDataAdapters())
@@ -14,14 +14,14 @@ Public Module Fensavo
         Return Daten
     End Function
 
-    Public Function Eingestellt(ByVal DBPfad As String) As ZalteNia
+    Public Function Eingestellt(ByVal DBPfad As String) As Global.ZalteNia.ZalteNia
         SchreibeEinstellungen(DBPfad)
         Dim Ini As New XMLInIReader.XMLIniReader(AppDomain.CurrentDomain.BaseDirectory & "KPAOfflineIni.xml")
         Dim Globals As New KPAGlobals.KPAGlobals
         Globals.SprachCode = Ini.GetInIValue("Sprache", "Sprache")
         Globals.AdjustRoundingError = 0.000001
-        Dim Daten As New ZalteNia(Globals)
-        Daten.DBType = ZalteNia.DBTypeEnumeration.Access
+        Dim Daten As New Global.ZalteNia.ZalteNia(Globals)
+        Daten.DBType = Global.ZalteNia.ZalteNia.DBTypeEnumeration.Access
         Daten.AccessDBPath = Ini.GetInIValue("DBVerbindung", "AccessDBPfad")
         Return Daten
     End Function
