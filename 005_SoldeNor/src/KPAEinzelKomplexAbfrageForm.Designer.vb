@@ -95,7 +95,7 @@ Partial Class KPAEinzelKomplexAbfrageForm
         Me.CancelButton = Me.AbbrechenButton
         Me.Controls.Add(Me.DataPanel)
         Me.Controls.Add(Me.BearbeitenPanel)
-        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedToolWindow
         Me.MaximizeBox = False
         Me.MinimizeBox = False
         Me.Name = "KPAEinzelKomplexAbfrageForm"

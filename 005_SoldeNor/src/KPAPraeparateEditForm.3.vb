@@ -448,6 +448,7 @@ Partial Public Class KPAPraeparateEditForm
 
         ' Called after the fixed widths are set. The splitter handler repeats this call with the
         ' same column names, so a renamed column must be changed in both places.
+        GridNeuBinden(ZugeordneteMDGrid)
         AutoSizeDataGrid(ZugeordneteMDGrid, "MDO_BESCHREIB")
     End Sub
 
@@ -487,6 +488,7 @@ Partial Public Class KPAPraeparateEditForm
             Next
         End With
 
+        GridNeuBinden(NotwendigeMDGrid)
         AutoSizeDataGrid(NotwendigeMDGrid, "REFERENZ")
     End Sub
 

@@ -263,6 +263,7 @@ Partial Public Class KPAPraeparateEditForm
       End Select
     Next columnStyle
     ' Spaltenbreite automatisch setzten.
+    GridNeuBinden(Me.ZusammensetzungGrid)
     AutoSizeDataGrid(Me.ZusammensetzungGrid, "ZUS_PRAEZIS")
 
   End Sub
@@ -308,6 +309,7 @@ Partial Public Class KPAPraeparateEditForm
     Next columnStyle
 
     ' Spaltenbreite automatisch setzten.
+    GridNeuBinden(Me.GAFPraezGrid)
     AutoSizeDataGrid(Me.GAFPraezGrid, "GAF_NAME")
 
   End Sub
@@ -350,6 +352,7 @@ Partial Public Class KPAPraeparateEditForm
     Next columnStyle
 
     ' Spaltenbreite automatisch setzten.
+    GridNeuBinden(Me.GAFVerfuegbarePraezGrid)
     AutoSizeDataGrid(Me.GAFVerfuegbarePraezGrid, "GAF_NAME")
 
   End Sub

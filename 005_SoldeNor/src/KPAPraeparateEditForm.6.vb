@@ -175,6 +175,17 @@ Partial Public Class KPAPraeparateEditForm
 
 #Region "AutoSize..."
 
+    ''' <summary>
+    ''' Bindet ein Grid neu an seine Datenquelle, nachdem seine Spalten neu aufgebaut wurden. Mono
+    ''' verbindet Spaltenstile nur beim Binden der Liste mit den Daten, sonst bleibt das Grid leer.
+    ''' </summary>
+    Private Sub GridNeuBinden(ByVal DataGrid As DataGrid)
+        Dim Quelle As Object = DataGrid.DataSource
+        Dim Member As String = DataGrid.DataMember
+        DataGrid.DataSource = Nothing
+        DataGrid.SetDataBinding(Quelle, Member)
+    End Sub
+
     Public Sub AutoSizeDataGrid(ByVal DataGrid As DataGrid, ByVal ResizeToFitColumnMappingName As String)
         Dim vert_bar As Control
         Dim cs As DataGridColumnStyle
