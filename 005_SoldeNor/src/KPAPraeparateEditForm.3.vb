@@ -196,6 +196,8 @@ Partial Public Class KPAPraeparateEditForm
                 BezeichnungPanel.Height = SachbezeichnungPanel.Height
             End If
 
+            RelationenBinden()
+
             ' manage Labels and Buttons
             mBindingManager = CType(BindingContext.Item(ZusammensetzungGrid.DataSource, ZusammensetzungGrid.DataMember), CurrencyManager)
             ' A single remedy allows the selection button only while the composition is still

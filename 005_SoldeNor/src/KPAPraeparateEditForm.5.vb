@@ -570,7 +570,7 @@ Partial Public Class KPAPraeparateEditForm
       ' Alle DataBindings des Grids ZugeordneteMDGrid aufheben.
       Me.ZugeordneteMDGrid.DataBindings.Clear()
       Me.ZugeordneteMDGrid.DataSource = mZalteNia.MainDataSet
-      Me.ZugeordneteMDGrid.DataMember = "OFFLINE_PRP.PRAEPARAT_MASTERDOSSIER"
+      RelationBinden(Me.ZugeordneteMDGrid, "OFFLINE_PRP.PRAEPARAT_MASTERDOSSIER")
 
       ' Alle DataBindings des Grids NotwendigeMDGrid aufheben.
       Me.NotwendigeMDGrid.DataBindings.Clear()
@@ -586,14 +586,14 @@ Partial Public Class KPAPraeparateEditForm
       Me.ZusammensetzungGrid.DataSource = mZalteNia.MainDataSet
       ' Through the relation the grid shows only the composition rows of the current OFFLINE_PRP
       ' row, and it changes when that position moves.
-      Me.ZusammensetzungGrid.DataMember = "OFFLINE_PRP.PRAEPARAT_ZUSAMMENSETZUNG"
+      RelationBinden(Me.ZusammensetzungGrid, "OFFLINE_PRP.PRAEPARAT_ZUSAMMENSETZUNG")
 
 
       ' --Galenische Formen--
       ' Alle DataBindings des Grids GAFPraezGrid aufheben.
       Me.GAFPraezGrid.DataBindings.Clear()
       Me.GAFPraezGrid.DataSource = mZalteNia.MainDataSet
-      Me.GAFPraezGrid.DataMember = "OFFLINE_PRP.PRAEPARAT_GAFPRAEZISIERUNG"
+      RelationBinden(Me.GAFPraezGrid, "OFFLINE_PRP.PRAEPARAT_GAFPRAEZISIERUNG")
 
 
       ' -- Verfügbare galenische Formen --

@@ -179,6 +179,24 @@ Partial Public Class KPAPraeparateEditForm
     ''' Bindet ein Grid neu an seine Datenquelle, nachdem seine Spalten neu aufgebaut wurden. Mono
     ''' verbindet Spaltenstile nur beim Binden der Liste mit den Daten, sonst bleibt das Grid leer.
     ''' </summary>
+    Private mRelationMember As New Dictionary(Of DataGrid, String)
+
+    ''' <summary>
+    ''' Bindet ein Grid über eine Relation von OFFLINE_PRP. Mono kann das nicht, solange OFFLINE_PRP keine Zeile
+    ''' hat (es liest dabei die aktuelle Zeile der Eltern-Tabelle); dann bindet RelationenBinden das Grid, sobald
+    ''' FormatForm ein Präparat öffnet.
+    ''' </summary>
+    Private Sub RelationBinden(ByVal DataGrid As DataGrid, ByVal Member As String)
+        mRelationMember(DataGrid) = Member
+        If mZalteNia.MainDataSet.Tables("OFFLINE_PRP").Rows.Count > 0 Then DataGrid.DataMember = Member
+    End Sub
+
+    Private Sub RelationenBinden()
+        For Each Eintrag As KeyValuePair(Of DataGrid, String) In mRelationMember
+            If Eintrag.Key.DataMember <> Eintrag.Value Then Eintrag.Key.DataMember = Eintrag.Value
+        Next
+    End Sub
+
     Private Sub GridNeuBinden(ByVal DataGrid As DataGrid)
         Dim Quelle As Object = DataGrid.DataSource
         Dim Member As String = DataGrid.DataMember
