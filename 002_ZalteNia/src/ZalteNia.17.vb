@@ -465,10 +465,10 @@ Partial Public Class ZalteNia
                 Dim CompleteFilePath As String
                 Dim FolderPath As String
                 Dim BackupFileName As New System.Text.StringBuilder
-                ' The folder keeps its trailing backslash. If AccessDBPath has no backslash,
-                ' InStrRev returns 0, the folder is empty and the backup is written to the current
-                ' directory.
-                FolderPath = AccessDBPath.Substring(0, InStrRev(AccessDBPath, "\"))
+                ' The folder keeps its trailing backslash, or slash in a path written for Mono. If
+                ' AccessDBPath has neither, the folder is empty and the backup is written to the
+                ' current directory.
+                FolderPath = AccessDBPath.Substring(0, AccessDBPath.LastIndexOfAny(New Char() {"\"c, "/"c}) + 1)
 
                 Dim BackupTime As DateTime = Now
                 ' Create the backup name.
