@@ -172,13 +172,20 @@ Public Class DraveRiaForm
         Dim Row, RowIndex As Integer
         Dim MDO_ID As String
         Dim NumberOfDeletedMasterdossiers As Integer = 0
+        Dim SelectedRows As New List(Of DataRow)
 
+        ' The selected rows are all looked up before the first deletion, which shifts the row
+        ' indices of the table and of the grid.
         For Each SelectedCellRange In SelectedCellRanges
           For Row = SelectedCellRange.Row To SelectedCellRange.Row + SelectedCellRange.RowCount - 1
             ' Selections are in view order, which reflects sorting and filtering. This maps each
             ' one to the model row used to index the table.
             RowIndex = Me.MasterdossierSpread_Sheet1.GetModelRowFromViewRow(Row)
-            DataRow = Me.ZalteNia.MainDataSet.Tables("OFFLINE_MDO").Rows(RowIndex)
+            SelectedRows.Add(Me.ZalteNia.MainDataSet.Tables("OFFLINE_MDO").Rows(RowIndex))
+          Next Row
+        Next SelectedCellRange
+
+        For Each DataRow In SelectedRows
             ' 1. Löschkriterium: Muss im Status "(neu)" sein
             ' 2. Löschkriterium: Darf nicht verwendet ( in OFFLINE_DOK enthalten) sein
             MDO_ID = CStr(DataRow("MDO_ID"))
@@ -201,8 +208,7 @@ Public Class DraveRiaForm
 
             End If
 
-          Next Row
-        Next SelectedCellRange
+        Next DataRow
 
         MessageBox.Show(MLString.ml_string(45, "Es wurden") & " " & NumberOfDeletedMasterdossiers & " " & MLString.ml_string(38, "Masterdossiers gelöscht!"),
                         MLString.ml_string(25, "Masterdossiers löschen"), MessageBoxButtons.OK, MessageBoxIcon.Information)

@@ -151,7 +151,12 @@ Public Class KPAMasterdossierEditForm
             ' written into this same row.
             dRow = CType(mBM.Current, DataRowView).Row
             ' Pushes the pending values from the bound controls into the current row before the
-            ' ids are read from it.
+            ' ids are read from it (under Mono EndCurrentEdit alone does not write them).
+            For Each Feld As Control In Me.DataPanel.Controls
+                For Each Bindung As Binding In Feld.DataBindings
+                    Bindung.WriteValue()
+                Next
+            Next
             Me.MasterdossierTextBox.DataBindings("Text").BindingManagerBase.EndCurrentEdit()
 
             ' The name and number columns are copied from the chosen ids so the main view can show
