@@ -1975,8 +1975,8 @@ Public Class KPAMainForm
                         MsgItemId = MsgItemRows(0)("MSG_ID")
 
                         'Sicherstellen, das nicht zwei Einträge mit gleicher ID da sind
-                        If importDataSet.Tables("MSG_DISPLAY").Select("MSG_ID='" & MsgItemId & "'").Length > 0 Then
-                            ' Aborts when any import row already carries the local ID, since
+                        If importDataSet.Tables("MSG_DISPLAY").Select("MSG_ID='" & MsgItemId & "'").Any(Function(r) r IsNot ImportMsgItem) Then
+                            ' Aborts when another import row already carries the local ID, since
                             ' assigning it would give two rows the same key.
                             MsgBox(MLString.ml_string(160, "Das Importfile enthält nicht eindeutige Einträge: ") _
                                                     & ControlChars.NewLine & "MSG_LANGUAGE_ID: " & ImportMsgItemLanguage _

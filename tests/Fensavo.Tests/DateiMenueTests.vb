@@ -1,0 +1,140 @@
+''' <summary>
+''' Das Menü Datei des gestarteten Programms: Stammdaten, Herstellvorschriften und Firmenbasisdossiers importieren,
+''' freigegebene Daten exportieren; dazu die Prüfung beim nächsten Start nach einem Stammdatenimport.
+''' </summary>
+Public Class DateiMenueTests
+    Implements IDisposable
+
+    Private ReadOnly mDatenbank As String = NeueDatenbank()
+    Private ReadOnly mOrdner As String = Path.GetDirectoryName(mDatenbank)
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each Offen As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            Offen.Dispose()
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub StammdatenImportSichertDieDatenbankUndBeendetZumNeustart()
+        Dim Datei As String = XmlDatei("Stammdaten.xml",
+            "<STOFF><STF_ID>S1</STF_ID><STB_ID>B1</STB_ID><STS_ID>1</STS_ID><THR_ID>1</THR_ID></STOFF>" &
+            "<STOFF_BEZEICHNUNG><STB_ID>B1</STB_ID><STB_NAME>Arnica montana</STB_NAME></STOFF_BEZEICHNUNG>" &
+            "<STOFF_SYNONYM><STF_ID>S1</STF_ID><STB_ID>B1</STB_ID></STOFF_SYNONYM>" &
+            "<STOFF_SYNONYMS><STF_ID>S1</STF_ID><STF_SYNS_INC>@Arnica montana</STF_SYNS_INC></STOFF_SYNONYMS>" &
+            "<FENSAVO_PARAMS><PARAM_NAME>has.version</PARAM_NAME><PARAM_VALUE>7</PARAM_VALUE></FENSAVO_PARAMS>" &
+            "<TERI_GAFO><TEGA_ID>1</TEGA_ID><TEGA_THR_ID>1</TEGA_THR_ID><TEGA_GAF_ID>1</TEGA_GAF_ID></TERI_GAFO>")
+        Dim Meldungen As New List(Of String)
+        Using Fenster As KPAMain.KPAMainForm = Hauptfenster(mDatenbank)
+            ' Nein zur Übersicht der Änderungen: nichts wird geschrieben.
+            Using d As New Dialoge()
+                d.Mit(Waehle(Datei)).Mit(Antwort("No", Meldungen)).Mit(Antwort("OK", Meldungen))
+                HauptmenueTests.Datei(Fenster, "Stammdaten importieren")
+                Assert.True(d.AlleBeantwortet)
+            End Using
+            Assert.Contains("Tabelle: STOFF" & vbNewLine & "Neue Daten: 1" & vbNewLine, Meldungen(0))
+            Assert.Equal("Import von neuen Stammdaten fehlgeschlagen!", Meldungen(1))
+            Assert.Equal("FALSE", Abfrage(mDatenbank, "SELECT PARAM_VALUE FROM FENSAVO_PARAMS WHERE PARAM_NAME = ?", "CheckPraeparate"))
+            Assert.True(Fenster.Visible)
+
+            Using d As New Dialoge()
+                d.Mit(Waehle(Datei)).Knopf("Yes").Knopf("Yes").Mit(Antwort("OK", Meldungen))
+                HauptmenueTests.Datei(Fenster, "Stammdaten importieren")
+                Assert.True(d.AlleBeantwortet)
+            End Using
+            Assert.Contains("FENSAVO wird jetzt beendet und muss neu gestartet werden.", Meldungen(2))
+            ' Geschlossen ohne die Frage beim Beenden.
+            Assert.False(Fenster.Visible)
+        End Using
+        Assert.Single(Directory.GetFiles(mOrdner, "Fensavo_*_bak.mdb"))
+        Assert.Equal("Arnica montana", Abfrage(mDatenbank, "SELECT STB_NAME FROM STOFF, STOFF_BEZEICHNUNG WHERE STOFF.STB_ID = STOFF_BEZEICHNUNG.STB_ID AND STF_ID = ?", "S1"))
+        Assert.Equal("7", Abfrage(mDatenbank, "SELECT PARAM_VALUE FROM FENSAVO_PARAMS WHERE PARAM_NAME = ?", "has.version"))
+        Assert.Equal("TRUE", Abfrage(mDatenbank, "SELECT PARAM_VALUE FROM FENSAVO_PARAMS WHERE PARAM_NAME = ?", "CheckPraeparate"))
+    End Sub
+
+    <Fact>
+    Public Sub NaechsterStartSetztUngueltigeBereitePraeparateZurueck()
+        Ausfuehren(mDatenbank, "UPDATE FENSAVO_PARAMS SET PARAM_VALUE = ? WHERE PARAM_NAME = ?", "TRUE", "CheckPraeparate")
+        Ausfuehren(mDatenbank, "INSERT INTO OFFLINE_FBD (FBD_ID, FBD_NUMMER) VALUES (?, ?)", "F1", "123456")
+        Ausfuehren(mDatenbank, "INSERT INTO OFFLINE_PRP (PRP_ID, PRP_SACHBEZ, FBD_ID, PRT_ID, THR_ID, GAF_ID, PST_ID) VALUES (?, ?, ?, ?, ?, ?, ?)",
+                   "P1", "Ohne Stoff", "F1", 1, 2, 1, 2)
+        Dim Liste As String = Nothing
+        Using d As New Dialoge()
+            d.Mit(Function(f)
+                      Liste = Element(Of TextBox)(f, "MessageTextBox").Text
+                      Element(Of Button)(f, "CopyClipboardButton").PerformClick()
+                      Element(Of Button)(f, "SchliessenButton").PerformClick()
+                      Return True
+                  End Function)
+            Using Fenster As KPAMain.KPAMainForm = Hauptfenster(mDatenbank)
+                Assert.True(d.AlleBeantwortet)
+            End Using
+        End Using
+        Assert.EndsWith("'Bereit f. Export' auf 'Neu' zurückgesetzt:" & vbNewLine & " - Ohne Stoff", Liste)
+        Assert.Equal(Liste, Clipboard.GetText())
+        Assert.Equal(0, CInt(Abfrage(mDatenbank, "SELECT PST_ID FROM OFFLINE_PRP WHERE PRP_ID = ?", "P1")))
+        Assert.Equal("FALSE", Abfrage(mDatenbank, "SELECT PARAM_VALUE FROM FENSAVO_PARAMS WHERE PARAM_NAME = ?", "CheckPraeparate"))
+    End Sub
+
+    <Fact>
+    Public Sub HerstellvorschriftenImportUebernimmtVerfahrenUndTexte()
+        ' Ein vorhandener Text mit seiner ID (geändert) und ein neues Verfahren mit neuem Text.
+        Dim Id As Integer = CInt(Abfrage(mDatenbank, "SELECT MSG_ID FROM MSG_DISPLAY WHERE MSG_LANGUAGE_ID = ? AND MSG_KEY = ?", "de", "manufacturingtechnique.1"))
+        Dim Datei As String = XmlDatei("Herstellvorschriften.xml", Text(Id, "manufacturingtechnique.1", "Urtinktur") & Text(9001, "manufacturingtechnique.4", "Verreibung") &
+            "<HERSTELLVERFAHREN><HVF_ID>4</HVF_ID><HVF_NAME>Verfahren 4</HVF_NAME><HVF_MSGKEY>manufacturingtechnique.4</HVF_MSGKEY>" &
+            "<HVF_MD_REQUIRED>0</HVF_MD_REQUIRED><HVF_SOR_IDX>4</HVF_SOR_IDX><HVF_HVS_ID>1</HVF_HVS_ID></HERSTELLVERFAHREN>")
+        ' Vertauschte IDs: der neue Text bekäme dieselbe ID wie der vorhandene.
+        Dim Falsch As String = XmlDatei("Vertauscht.xml", Text(9001, "manufacturingtechnique.1", "Urtinktur") & Text(Id, "manufacturingtechnique.4", "Verreibung"))
+        Dim Meldungen As New List(Of String)
+        Using Fenster As KPAMain.KPAMainForm = Hauptfenster(mDatenbank)
+            Using d As New Dialoge()
+                d.Mit(Waehle(Falsch)).Mit(Antwort("OK", Meldungen)).Mit(Antwort("OK", Meldungen))
+                HauptmenueTests.Datei(Fenster, "Herstellvorschriften importieren")
+                Assert.True(d.AlleBeantwortet)
+            End Using
+            Assert.StartsWith("Das Importfile enthält nicht eindeutige Einträge:", Meldungen(0))
+            Assert.Equal("Der Import von Herstellverfahren war nicht erfolgreich", Meldungen(1))
+            Assert.True(Fenster.Visible)
+
+            Using d As New Dialoge()
+                d.Mit(Waehle(Datei)).Mit(Antwort("OK", Meldungen))
+                HauptmenueTests.Datei(Fenster, "Herstellvorschriften importieren")
+                Assert.True(d.AlleBeantwortet)
+            End Using
+            Assert.Equal("Der Import von Herstellverfahren war erfolgreich" & vbNewLine & "FENSAVO wird jetzt beendet und muss neu gestartet werden.", Meldungen(2))
+            Assert.False(Fenster.Visible)
+        End Using
+        Assert.Equal("Urtinktur", Abfrage(mDatenbank, "SELECT MSG_DISPLAY FROM MSG_DISPLAY WHERE MSG_LANGUAGE_ID = ? AND MSG_KEY = ?", "de", "manufacturingtechnique.1"))
+        Assert.Equal("Verreibung", Abfrage(mDatenbank, "SELECT HVF_NAME FROM V_HERSTELLVERFAHREN WHERE HVF_ID = ? AND HVF_LANGUAGE_ID = ?", 4, "de"))
+    End Sub
+
+#Region "Hilfen"
+    ''' <summary>Schreibt eine XML-Datei mit diesen Tabellenzeilen in den Ordner der Testdatenbank.</summary>
+    Private Function XmlDatei(ByVal Name As String, ByVal Zeilen As String) As String
+        Dim Datei As String = Path.Combine(mOrdner, Name)
+        File.WriteAllText(Datei, "<?xml version=""1.0"" standalone=""yes""?><NewDataSet>" & Zeilen & "</NewDataSet>")
+        Return Datei
+    End Function
+
+    Private Shared Function Text(ByVal MSG_ID As Integer, ByVal MSG_KEY As String, ByVal Anzeige As String) As String
+        Return "<MSG_DISPLAY><MSG_ID>" & MSG_ID & "</MSG_ID><MSG_LANGUAGE_ID>de</MSG_LANGUAGE_ID><MSG_KEY>" & MSG_KEY & "</MSG_KEY>" &
+               "<MSG_DISPLAY_TEXT>" & Anzeige & "</MSG_DISPLAY_TEXT></MSG_DISPLAY>"
+    End Function
+
+    ''' <summary>Beantwortet einen Datei-Dialog (unter Mono ein Formular): Dateiname eintragen, Öffnen bzw. Speichern.</summary>
+    Private Shared Function Waehle(ByVal Datei As String) As Func(Of Form, Boolean)
+        Return Function(f)
+                   f.Controls.OfType(Of ComboBox)().Single(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = Datei
+                   Return Dialoge.Druecke(f, "Open") OrElse Dialoge.Druecke(f, "Save")
+               End Function
+    End Function
+
+    ''' <summary>Merkt sich den Text einer MessageBox und drückt ihren Knopf.</summary>
+    Private Shared Function Antwort(ByVal Knopf As String, ByVal Meldungen As List(Of String)) As Func(Of Form, Boolean)
+        Return Function(f)
+                   Meldungen.Add(HauptmenueTests.Meldung(f))
+                   Return Dialoge.Druecke(f, Knopf)
+               End Function
+    End Function
+#End Region
+
+End Class
