@@ -12,6 +12,7 @@ Public Class DateiMenueTests
         For Each Offen As Form In Application.OpenForms.Cast(Of Form)().ToList()
             Offen.Dispose()
         Next
+        Directory.Delete(mOrdner, True)
     End Sub
 
     <Fact>
@@ -107,6 +108,87 @@ Public Class DateiMenueTests
         Assert.Equal("Verreibung", Abfrage(mDatenbank, "SELECT HVF_NAME FROM V_HERSTELLVERFAHREN WHERE HVF_ID = ? AND HVF_LANGUAGE_ID = ?", 4, "de"))
     End Sub
 
+    <Fact>
+    Public Sub FirmenbasisdossierImportFuegtDossiersUndPraeparateEin()
+        Dim Ohne As String = XmlDatei("OhneFBD.xml", "<OFFLINE_MDO><MDO_ID>M9</MDO_ID><MDO_NUMMER>654321.0001</MDO_NUMMER></OFFLINE_MDO>")
+        ' P8 (Therapierichtung 11) wird mit seiner Zusammensetzung ausgelassen.
+        Dim Datei As String = XmlDatei("FBD.xml",
+            "<OFFLINE_FBD><FBD_ID>F9</FBD_ID><FBD_NUMMER>654321</FBD_NUMMER></OFFLINE_FBD>" &
+            "<OFFLINE_MDO><MDO_ID>M9</MDO_ID><MDO_NUMMER>654321.0001</MDO_NUMMER><MDO_BENENN>Arnica</MDO_BENENN><FBD_ID>F9</FBD_ID><MDS_ID>3</MDS_ID><MDT_ID>1</MDT_ID></OFFLINE_MDO>" &
+            Praeparat("P9", "Arnica D6", 2) & Praeparat("P8", "Kombination", 11) &
+            "<OFFLINE_ZUS><ZUS_ID>Z8</ZUS_ID><PRP_ID>P8</PRP_ID><ZUS_POT_HOEHE>6</ZUS_POT_HOEHE></OFFLINE_ZUS>" &
+            "<OFFLINE_PRAEP_MDS><PRP_ID>P9</PRP_ID><MDO_ID>M9</MDO_ID></OFFLINE_PRAEP_MDS>" &
+            "<OFFLINE_PRAEP_GFS><PRP_ID>P9</PRP_ID><GAF_ID>101</GAF_ID></OFFLINE_PRAEP_GFS>")
+        Dim Meldungen As New List(Of String)
+        Using Fenster As KPAMain.KPAMainForm = Hauptfenster(mDatenbank)
+            Using d As New Dialoge()
+                d.Mit(Waehle(Ohne)).Mit(Antwort("OK", Meldungen)).Mit(Antwort("OK", Meldungen))
+                HauptmenueTests.Datei(Fenster, "Firmenbasisdossiers importieren")
+                d.Mit(Waehle(Datei)).Mit(Antwort("OK", Meldungen))
+                HauptmenueTests.Datei(Fenster, "Firmenbasisdossiers importieren")
+                Assert.True(d.AlleBeantwortet)
+            End Using
+            Assert.Equal({"Das Import File enthält keine Firmenbasisdossiers!", "Der Import von Firmenbasisdossiers war nicht erfolgreich",
+                          "Der Import von Firmenbasisdossiers war erfolgreich" & vbNewLine & "FENSAVO wird jetzt beendet und muss neu gestartet werden."}, Meldungen)
+            Assert.False(Fenster.Visible)
+        End Using
+        Assert.Equal("654321.0001 Arnica", Abfrage(mDatenbank, "SELECT MDO_NUMMER || ' ' || MDO_BENENN FROM OFFLINE_MDO JOIN OFFLINE_FBD ON OFFLINE_FBD.FBD_ID = OFFLINE_MDO.FBD_ID WHERE FBD_NUMMER = ?", "654321"))
+        Assert.Equal("P9 3 1 M9 101", Abfrage(mDatenbank, "SELECT group_concat(p.PRP_ID || ' ' || PST_ID || ' ' || PRP_VALIDIERT || ' ' || MDO_ID || ' ' || g.GAF_ID) FROM OFFLINE_PRP p " &
+                                                      "JOIN OFFLINE_PRAEP_MDS m ON m.PRP_ID = p.PRP_ID JOIN OFFLINE_PRAEP_GFS g ON g.PRP_ID = p.PRP_ID WHERE length(PRP_GAF_ID) = ?", 36))
+        Assert.Equal(1L, Abfrage(mDatenbank, "SELECT (SELECT count(*) FROM OFFLINE_PRP) + (SELECT count(*) FROM OFFLINE_ZUS)"))
+
+        ' Beim nächsten Start dieselbe Datei noch einmal: die Nummer ist schon vorhanden.
+        Meldungen.Clear()
+        Using Fenster As KPAMain.KPAMainForm = Hauptfenster(mDatenbank)
+            Using d As New Dialoge()
+                d.Mit(Waehle(Datei)).Mit(Antwort("OK", Meldungen)).Mit(Antwort("OK", Meldungen))
+                HauptmenueTests.Datei(Fenster, "Firmenbasisdossiers importieren")
+                Assert.True(d.AlleBeantwortet)
+            End Using
+            Assert.Equal({"Es ist bereits ein Firmenbasisdossier mit der Nummer '654321' vorhanden!", "Der Import von Firmenbasisdossiers war nicht erfolgreich"}, Meldungen)
+            Assert.True(Fenster.Visible)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ExportSchreibtDieFreigegebenenDatenUndMarktSieAlsExportiert()
+        ' P1 ist ein gültiges Einzelmittel, P2 ohne Stoff wird beim Export auf Neu zurückgesetzt.
+        Ausfuehren(mDatenbank, "INSERT INTO STOFF_BEZEICHNUNG (STB_ID, STB_NAME) VALUES (?, ?)", "B1", "Arnica")
+        Ausfuehren(mDatenbank, "INSERT INTO STOFF (STF_ID, STB_ID, STS_ID, THR_ID, STF_MD_REQUIRED) VALUES (?, ?, ?, ?, ?)", "S1", "B1", 1, 2, 0)
+        Ausfuehren(mDatenbank, "INSERT INTO STOFF_MELDEVERFAHREN (STFMLD_ID, STF_ID, GAF_ID, POT_ID, STFMLD_POT_HOEHE) VALUES (?, ?, ?, ?, ?)", "SM1", "S1", 1, 2, 6)
+        Ausfuehren(mDatenbank, "INSERT INTO OFFLINE_FBD (FBD_ID, FBD_NUMMER) VALUES (?, ?)", "F1", "123456")
+        Ausfuehren(mDatenbank, "INSERT INTO OFFLINE_MDO (MDO_ID, MDO_NUMMER, MDO_BENENN, FBD_ID, MDT_ID, MDS_ID) VALUES (?, ?, ?, ?, ?, ?)", "M1", "123456.0001", "Potenzierung", "F1", 3, 2)
+        For Each P As String() In {({"P1", "S1", "Arnica D12"}), ({"P2", Nothing, "Ohne Stoff"})}
+            Ausfuehren(mDatenbank, "INSERT INTO OFFLINE_PRP (PRP_ID, STF_ID, PRP_SACHBEZ, FBD_ID, PRT_ID, THR_ID, GAF_ID, PST_ID) VALUES (?, ?, ?, ?, ?, ?, ?, ?)", P(0), If(P(1), DBNull.Value), P(2), "F1", 1, 2, 1, 2)
+        Next
+        Ausfuehren(mDatenbank, "INSERT INTO OFFLINE_PRAEP_GFS (PRP_GAF_ID, PRP_ID, GAF_ID) VALUES (?, ?, ?)", "G1", "P1", 101)
+        Ausfuehren(mDatenbank, "INSERT INTO OFFLINE_ZUS (ZUS_ID, PRP_ID, STF_ID, POT_ID, ZUS_POT_HOEHE, ZUS_MENGE, ZUE_ID, QUA_ID, HVF_ID) VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?)",
+                   "Z1", "P1", "S1", 2, 12, 0, 0, 1, 1)
+        Dim Datei As String = Path.Combine(mOrdner, "Export.xml")
+        Dim Meldungen As New List(Of String)
+        Using Fenster As KPAMain.KPAMainForm = Hauptfenster(mDatenbank)
+            ' Abbrechen im Speichern-Dialog: nichts wird exportiert.
+            Using d As New Dialoge()
+                d.Mit(Antwort("OK", Meldungen)).Knopf("Cancel").Mit(Antwort("OK", Meldungen))
+                HauptmenueTests.Datei(Fenster, "Freigegebene Daten exportieren")
+                d.Mit(Waehle(Datei)).Mit(Antwort("OK", Meldungen))
+                HauptmenueTests.Datei(Fenster, "Freigegebene Daten exportieren")
+                Assert.True(d.AlleBeantwortet)
+            End Using
+            Assert.Contains("'Ohne Stoff'", Meldungen(0))
+            Assert.Equal("Präparatmeldungen wurden nicht exportiert!", Meldungen(1))
+            Assert.Equal("Es wurden 1 Präparate und " & vbNewLine & "1 Masterdossiers exportiert! ", Meldungen(2))
+        End Using
+        Dim Export As New DataSet
+        Export.ReadXml(Datei)
+        Assert.Equal({"P1"}, From r As DataRow In Export.Tables("OFFLINE_PRP").Rows Select r("PRP_ID"))
+        Assert.Equal({"M1"}, From r As DataRow In Export.Tables("OFFLINE_MDO").Rows Select r("MDO_ID"))
+        Assert.Equal({"123456"}, From r As DataRow In Export.Tables("OFFLINE_FBD").Rows Select r("FBD_NUMMER"))
+        Assert.Equal({"Z1"}, From r As DataRow In Export.Tables("OFFLINE_ZUS").Rows Select r("ZUS_ID"))
+        Assert.Equal("P1 3 1, P2 0 0", Abfrage(mDatenbank, "SELECT group_concat(PRP_ID || ' ' || PST_ID || ' ' || (PRP_FIRST_EXPORTED IS NOT NULL), ', ') FROM (SELECT * FROM OFFLINE_PRP ORDER BY PRP_ID)"))
+        Assert.Equal(3, CInt(Abfrage(mDatenbank, "SELECT MDS_ID FROM OFFLINE_MDO WHERE MDO_LAST_EXPORTED IS NOT NULL")))
+    End Sub
+
 #Region "Hilfen"
     ''' <summary>Schreibt eine XML-Datei mit diesen Tabellenzeilen in den Ordner der Testdatenbank.</summary>
     Private Function XmlDatei(ByVal Name As String, ByVal Zeilen As String) As String
@@ -115,6 +197,13 @@ Public Class DateiMenueTests
         Return Datei
     End Function
 
+    ''' <summary>Ein Einzelmittel von F9 in der Form der Importdatei: Einnahme innerlich, Status Neu.</summary>
+    Private Shared Function Praeparat(ByVal PRP_ID As String, ByVal Sachbezeichnung As String, ByVal THR_ID As Integer) As String
+        Return "<OFFLINE_PRP><PRP_ID>" & PRP_ID & "</PRP_ID><PRP_SACHBEZ>" & Sachbezeichnung & "</PRP_SACHBEZ><FBD_ID>F9</FBD_ID>" &
+               "<PRT_ID>1</PRT_ID><THR_ID>" & THR_ID & "</THR_ID><GAF_ID>1</GAF_ID><PST_ID>0</PST_ID></OFFLINE_PRP>"
+    End Function
+
+    ''' <summary>Ein deutscher Anzeigetext in der Form der Importdatei.</summary>
     Private Shared Function Text(ByVal MSG_ID As Integer, ByVal MSG_KEY As String, ByVal Anzeige As String) As String
         Return "<MSG_DISPLAY><MSG_ID>" & MSG_ID & "</MSG_ID><MSG_LANGUAGE_ID>de</MSG_LANGUAGE_ID><MSG_KEY>" & MSG_KEY & "</MSG_KEY>" &
                "<MSG_DISPLAY_TEXT>" & Anzeige & "</MSG_DISPLAY_TEXT></MSG_DISPLAY>"
