@@ -221,8 +221,11 @@ Partial Public Class KPAPraeparateEditForm
                 ' The synonym name becomes both the substance name and the product's PRP_SACHBEZ.
                 ZalteNia.MainDataSet.Tables("OFFLINE_PRP").Rows(BindingManager.Position)("PRP_SACHBEZ") = StoffBezeichnung
                 ' The rows were written directly, so the pending edit behind the name text box is
-                ' committed here.
+                ' committed here, and both text boxes read the new names (Mono does not refresh
+                ' them from a row written directly).
                 StoffnameTextBox.DataBindings.Item("Text").BindingManagerBase.EndCurrentEdit()
+                StoffnameTextBox.DataBindings.Item("Text").ReadValue()
+                SachbezeichnungTextBox.DataBindings.Item("Text").ReadValue()
             End If
         Catch exc As Exception
             MessageBox.Show(MLString.ml_string(49, "Unerwarteter Fehler in ") & MethodenName & vbNewLine & exc.Message, MLString.ml_string(50, "Fehler!"), MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -361,7 +364,8 @@ Partial Public Class KPAPraeparateEditForm
     Private Sub GalenischeFormComboBox_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GalenischeFormComboBox.SelectedIndexChanged
         Try
             ' The new combo value is committed to the bound row first, so the code below reads the
-            ' changed form.
+            ' changed form (EndCurrentEdit alone does not write it under Mono).
+            GalenischeFormComboBox.DataBindings("SelectedValue").WriteValue()
             GalenischeFormComboBox.DataBindings("SelectedValue").BindingManagerBase.EndCurrentEdit()
 
             Dim GFIsTopic As Boolean

@@ -107,6 +107,7 @@ Partial Public Class KPAPraeparateEditForm
                     ' This pushes the combo box value into the bound preparation row. It runs
                     ' after the cleanup, so the row gets its new FBD_ID only once the old
                     ' assignments are gone.
+                    FirmenbasisDossierComboBox.DataBindings.Item("SelectedValue").WriteValue()
                     FirmenbasisDossierComboBox.DataBindings.Item("SelectedValue").BindingManagerBase.EndCurrentEdit()
                 End If
 

@@ -175,20 +175,20 @@ Partial Public Class KPAPraeparateEditForm
 
 #Region "AutoSize..."
 
-    ''' <summary>
-    ''' Bindet ein Grid neu an seine Datenquelle, nachdem seine Spalten neu aufgebaut wurden. Mono
-    ''' verbindet Spaltenstile nur beim Binden der Liste mit den Daten, sonst bleibt das Grid leer.
-    ''' </summary>
     Private mRelationMember As New Dictionary(Of DataGrid, String)
 
     ''' <summary>
     ''' Bindet ein Grid über eine Relation von OFFLINE_PRP. Mono kann das nicht, solange OFFLINE_PRP keine Zeile
-    ''' hat (es liest dabei die aktuelle Zeile der Eltern-Tabelle); dann bindet RelationenBinden das Grid, sobald
-    ''' FormatForm ein Präparat öffnet.
+    ''' hat (es liest dabei die aktuelle Zeile der Eltern-Tabelle); bis dahin zeigt das Grid die Kind-Tabelle der
+    ''' Relation, und RelationenBinden bindet es, sobald FormatForm ein Präparat öffnet.
     ''' </summary>
     Private Sub RelationBinden(ByVal DataGrid As DataGrid, ByVal Member As String)
         mRelationMember(DataGrid) = Member
-        If mZalteNia.MainDataSet.Tables("OFFLINE_PRP").Rows.Count > 0 Then DataGrid.DataMember = Member
+        If mZalteNia.MainDataSet.Tables("OFFLINE_PRP").Rows.Count > 0 Then
+            DataGrid.DataMember = Member
+        Else
+            DataGrid.DataMember = mZalteNia.MainDataSet.Relations(Member.Split("."c)(1)).ChildTable.TableName
+        End If
     End Sub
 
     Private Sub RelationenBinden()
@@ -197,6 +197,10 @@ Partial Public Class KPAPraeparateEditForm
         Next
     End Sub
 
+    ''' <summary>
+    ''' Bindet ein Grid neu an seine Datenquelle, nachdem seine Spalten neu aufgebaut wurden. Mono
+    ''' verbindet Spaltenstile nur beim Binden der Liste mit den Daten, sonst bleibt das Grid leer.
+    ''' </summary>
     Private Sub GridNeuBinden(ByVal DataGrid As DataGrid)
         Dim Quelle As Object = DataGrid.DataSource
         Dim Member As String = DataGrid.DataMember

@@ -129,7 +129,7 @@ Partial Class KPAStoffListeForm
         'AbbrechenButton
         '
         Me.AbbrechenButton.BackColor = System.Drawing.Color.LightSteelBlue
-        Me.AbbrechenButton.DialogResult = System.Windows.Forms.DialogResult.OK
+        Me.AbbrechenButton.DialogResult = System.Windows.Forms.DialogResult.Cancel
         resources.ApplyResources(Me.AbbrechenButton, "AbbrechenButton")
         Me.AbbrechenButton.Name = "AbbrechenButton"
         Me.AbbrechenButton.UseVisualStyleBackColor = False
@@ -137,7 +137,6 @@ Partial Class KPAStoffListeForm
         'UebernehmenButton
         '
         Me.UebernehmenButton.BackColor = System.Drawing.Color.LightSteelBlue
-        Me.UebernehmenButton.DialogResult = System.Windows.Forms.DialogResult.OK
         resources.ApplyResources(Me.UebernehmenButton, "UebernehmenButton")
         Me.UebernehmenButton.Name = "UebernehmenButton"
         Me.UebernehmenButton.UseVisualStyleBackColor = False

@@ -159,9 +159,10 @@ Public Class KPAStoffListeForm
 
     End Sub
     Private Sub KPAStoffListeForm_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        ' Closing is cancelled and the form is only hidden, so the same instance and its filter
-        ' state are reused on the next show. StoffUebernehmen records whether it was left with OK.
-        e.Cancel = True
+        ' A form shown without ShowDialog only hides, so the same instance and its filter state are
+        ' reused on the next show; a dialog closes (ShowDialog does not dispose it). StoffUebernehmen
+        ' records whether it was left with OK.
+        e.Cancel = Not Me.Modal
 
         Me.Visible = False
         If Me.DialogResult = Windows.Forms.DialogResult.OK Then
@@ -190,8 +191,7 @@ Public Class KPAStoffListeForm
         StoffAuswaehlen()
     End Sub
     Private Sub AbbrechenButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AbbrechenButton.Click
-        ' The designer gives this button DialogResult OK. This assignment runs after the click has
-        ' set it, so Closing sees Cancel and StoffUebernehmen stays False.
+        ' Closing sees Cancel, so StoffUebernehmen stays False.
         Me.DialogResult = Windows.Forms.DialogResult.Cancel
 
     End Sub
@@ -350,9 +350,8 @@ Public Class KPAStoffListeForm
                             ml_string(36, "Es ist aber die Therapierichtung '") & StrTherapierichtungenName & ml_string(37, "' ausgewählt.") & vbNewLine & vbNewLine & _
                             ml_string(38, "Den gewählten Stoff trotzdem übernehmen?"), ml_string(39, "Stoff/Therapierichtung"), MessageBoxButtons.YesNo, _
                             MessageBoxIcon.Information, MessageBoxDefaultButton.Button1) <> Windows.Forms.DialogResult.Yes Then
-                                ' With UebernehmenButton the form's DialogResult is already OK
-                                ' when this runs. Resetting it to None keeps the dialog open after
-                                ' the user declines.
+                                ' With DialogResult None the dialog stays open after the user
+                                ' declines.
                                 Me.DialogResult = Windows.Forms.DialogResult.None
                                 Exit Function
                             End If
