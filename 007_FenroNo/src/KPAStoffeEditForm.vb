@@ -169,7 +169,8 @@ Public Class KPAStoffeEditForm
                 PotenzierungsartComboBox.SelectedIndex = -1
                 PotenzierungsartComboBox.SelectedIndex = -1
             Else
-                PotenzierungsartComboBox.SelectedValue = mPOT_ID
+                ' The list holds the POT_ID values as Integer; Mono finds no item for the enum value.
+                PotenzierungsartComboBox.SelectedValue = CInt(mPOT_ID)
             End If
         End Set
     End Property
