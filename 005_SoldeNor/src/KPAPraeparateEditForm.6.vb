@@ -445,6 +445,9 @@ Partial Public Class KPAPraeparateEditForm
             End Try
 
             dr.EndEdit()
+            ' Mono does not refresh the bound text boxes from a row written directly.
+            StoffnameTextBox.DataBindings("Text").ReadValue()
+            SachbezeichnungTextBox.DataBindings("Text").ReadValue()
         End If
     End Sub
 

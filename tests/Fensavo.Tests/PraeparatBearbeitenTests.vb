@@ -1,0 +1,177 @@
+''' <summary>
+''' Die Bearbeitung eines Präparates (KPAPraeparateEditForm) mit Stoffliste, Potenz-/Stoffdialog und Masterdossier-Auswahl,
+''' geöffnet über Präparate → Neu. Daten: Firmenbasisdossiers F1 (Masterdossier MD-1) und F2 (MD-2); Stoffe S1 Arnica
+''' montana (ohne Therapierichtung, innerlich meldefähig ab D4) und S2 Bellis perennis (Pflanzenheilkunde).
+''' </summary>
+Public Class PraeparatBearbeitenTests
+    Implements IDisposable
+
+    Private ReadOnly mDatenbank As String = NeueDatenbank()
+
+    Public Sub New()
+        For Each Fbd In {"F1|123456", "F2|654321"}
+            Ausfuehren(mDatenbank, "INSERT INTO OFFLINE_FBD (FBD_ID, FBD_NUMMER) VALUES (?, ?)", Fbd.Split("|"c))
+        Next
+        For Each Mdo In {"M1|MD-1|Arnica Urtinktur|F1", "M2|MD-2|Salbengrundlage|F2"}
+            Ausfuehren(mDatenbank, "INSERT INTO OFFLINE_MDO (MDO_ID, MDO_NUMMER, MDO_BENENN, FBD_ID, MDS_ID, MDT_ID) VALUES (?, ?, ?, ?, 0, 1)", Mdo.Split("|"c))
+        Next
+        Stoff("S1", "Arnica montana", DBNull.Value)
+        Stoff("S2", "Bellis perennis", 12)
+        Ausfuehren(mDatenbank, "INSERT INTO STOFF_MELDEVERFAHREN (STFMLD_ID, STFMLD_POT_HOEHE, POT_ID, GAF_ID, STF_ID) VALUES ('L1', 4, 2, 1, 'S1')")
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each Offen As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            Offen.Dispose()
+        Next
+    End Sub
+
+#Region "Kopfdaten, Speichern, Validieren, Abbrechen"
+    <Fact>
+    Public Sub KopfdatenWerdenMitSpeichernUndSchliessenGespeichert()
+        Using Fenster As KPAMain.KPAMainForm = Hauptfenster(mDatenbank)
+            Dim Edit As SoldeNor.KPAPraeparateEditForm = Neu(Fenster, False)
+            Tippe(Edit, "SachbezeichnungTextBox", "Globuli")
+            ' Eine andere Therapierichtung leert die Sachbezeichnung und bietet nur ihre Applikationsarten an.
+            Waehle(Edit, "TherapierichtungComboBox", "Schulmedizin")
+            Assert.Equal("", Element(Of Control)(Edit, "SachbezeichnungTextBox").Text)
+            Assert.Equal({"Einnahme innerlich", "Anwendung äusserlich"}, Element(Of ComboBox)(Edit, "GalenischeFormComboBox").Items.Cast(Of DataRowView)().Select(Function(z) z("GAF_NAME")))
+            Waehle(Edit, "GalenischeFormComboBox", "Einnahme innerlich")
+            Assert.True(Element(Of Control)(Edit, "GAFPraezMainPanel").Visible)
+            Assert.False(Element(Of Control)(Edit, "MDBearbeitenPanel").Enabled)
+            Waehle(Edit, "FirmenbasisDossierComboBox", "123456")
+            Assert.True(Element(Of Control)(Edit, "MDBearbeitenPanel").Enabled)
+            Tippe(Edit, "SachbezeichnungTextBox", "Globuli comp.")
+            Tippe(Edit, "ArtikelNummerTextBox", "A-77")
+
+            Druecke(Edit, "SchliessenButton")
+            Assert.Equal(KPAGlobals.KPAGlobals.MainModeEnumeration.PraeparatMode, Fenster.KPAGlobals.MainMode)
+            Assert.Equal("Globuli comp.|A-77|1|1|F1|2|0", Abfrage(mDatenbank, "SELECT PRP_SACHBEZ || '|' || PRP_ART_NR || '|' || THR_ID || '|' || GAF_ID || '|' || FBD_ID || '|' || PRT_ID || '|' || PST_ID FROM OFFLINE_PRP"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SpeichernVerlangtDieSachbezeichnungUndBleibtInDerBearbeitung()
+        Using Fenster As KPAMain.KPAMainForm = Hauptfenster(mDatenbank)
+            Dim Edit As SoldeNor.KPAPraeparateEditForm = Neu(Fenster, False)
+            Kopf(Edit)
+            Using d As New Dialoge()
+                d.Knopf("OK")
+                Druecke(Edit, "SpeichernButton")
+                Assert.Equal({"Präparat speichern"}, d.Titel)
+            End Using
+            Assert.Equal(0, CInt(Abfrage(mDatenbank, "SELECT COUNT(*) FROM OFFLINE_PRP")))
+
+            Tippe(Edit, "SachbezeichnungTextBox", "Globuli comp.")
+            Druecke(Edit, "SpeichernButton")
+            Tippe(Edit, "ArtikelNummerTextBox", "A-78")
+            Druecke(Edit, "SpeichernButton")
+            Assert.True(Edit.Visible)
+            ' Der zweite Aufruf ändert das gespeicherte Präparat; ohne Stoff ist es nicht validiert.
+            Assert.Equal("Globuli comp.|A-78|0", Abfrage(mDatenbank, "SELECT PRP_SACHBEZ || '|' || PRP_ART_NR || '|' || PRP_VALIDIERT FROM OFFLINE_PRP"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ValidierenMeldetFehlendeEingabenOderDieVerletztenRegeln()
+        Dim Meldungen As New List(Of String)
+        Using Fenster As KPAMain.KPAMainForm = Hauptfenster(mDatenbank)
+            Dim Edit As SoldeNor.KPAPraeparateEditForm = Neu(Fenster, False)
+            Kopf(Edit)
+            Using d As New Dialoge()
+                d.Mit(Gelesen(Meldungen)).Mit(Gelesen(Meldungen)).Mit(Gelesen(Meldungen))
+                Druecke(Edit, "ValidierenButton")
+                Tippe(Edit, "SachbezeichnungTextBox", "Globuli comp.")
+                Druecke(Edit, "ValidierenButton")
+                Assert.Equal({"Präparat speichern", "Hinweis", "Validierung Präparat"}, d.Titel)
+            End Using
+        End Using
+        Assert.Contains(" - Sachbezeichnung", Meldungen(0))
+        Assert.StartsWith("Das Präparat benötigt mindestens 1 zugeordneten Stoff/Potenz", Meldungen(2))
+        Assert.Equal(0, CInt(Abfrage(mDatenbank, "SELECT COUNT(*) FROM OFFLINE_PRP")))
+    End Sub
+#End Region
+
+#Region "Hilfen"
+    ''' <summary>Wählt Schulmedizin, Einnahme innerlich und das Firmenbasisdossier 123456.</summary>
+    Private Sub Kopf(ByVal Edit As Form)
+        Waehle(Edit, "TherapierichtungComboBox", "Schulmedizin")
+        Waehle(Edit, "GalenischeFormComboBox", "Einnahme innerlich")
+        Waehle(Edit, "FirmenbasisDossierComboBox", "123456")
+    End Sub
+
+    ''' <summary>Merkt sich den Text der Meldung und schliesst sie mit OK.</summary>
+    Private Function Gelesen(ByVal Texte As List(Of String)) As Func(Of Form, Boolean)
+        Return Function(f)
+                   Texte.Add(CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)))
+                   Return Dialoge.Druecke(f, "OK")
+               End Function
+    End Function
+
+    Private Sub Stoff(ByVal STF_ID As String, ByVal Name As String, ByVal THR_ID As Object)
+        Ausfuehren(mDatenbank, "INSERT INTO STOFF_BEZEICHNUNG (STB_ID, STB_NAME) VALUES (?, ?)", "B" & STF_ID, Name)
+        Ausfuehren(mDatenbank, "INSERT INTO STOFF (STF_ID, STB_ID, STS_ID, THR_ID, STF_MD_REQUIRED) VALUES (?, ?, 1, ?, 0)", STF_ID, "B" & STF_ID, THR_ID)
+        Ausfuehren(mDatenbank, "INSERT INTO STOFF_SYNONYMS (STF_ID, STF_SYNS_INC, STF_SYNS_EXC) VALUES (?, ?, '')", STF_ID, "@" & Name)
+    End Sub
+
+    ''' <summary>Präparate → Neu, die Frage nach Einzel- oder Komplexmittel beantwortet; gibt die Bearbeitung zurück.</summary>
+    Private Function Neu(ByVal Fenster As KPAMain.KPAMainForm, ByVal Einzelmittel As Boolean) As SoldeNor.KPAPraeparateEditForm
+        Menue(Fenster, "Präparate")
+        Using d As New Dialoge()
+            d.Mit(Function(f)
+                      Element(Of RadioButton)(f, If(Einzelmittel, "EinzelmittelRadioButton", "KomplexmittelRadioButton")).Checked = True
+                      Return Dialoge.Druecke(f, "OK")
+                  End Function)
+            Druecke(Fenster.SoldeNorForm, "NeuButton")
+            Assert.True(d.AlleBeantwortet)
+        End Using
+        Assert.True(Fenster.KPAPraeparateEditForm.Visible)
+        Return Fenster.KPAPraeparateEditForm
+    End Function
+
+    ''' <summary>Wählt wie ein Benutzer einen Eintrag der Liste.</summary>
+    Private Sub Waehle(ByVal Formular As Control, ByVal Name As String, ByVal Text As String)
+        Dim Liste As ComboBox = Element(Of ComboBox)(Formular, Name)
+        Liste.SelectedIndex = Liste.FindStringExact(Text)
+        Assert.NotEqual(-1, Liste.SelectedIndex)
+        GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Liste, {EventArgs.Empty})
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>Tippt den Text in das Feld und verlässt es (die Bindung übernimmt ihn beim Verlassen).</summary>
+    Private Sub Tippe(ByVal Formular As Control, ByVal Name As String, ByVal Text As String)
+        Dim Feld As Control = Element(Of Control)(Formular, Name)
+        Assert.True(Feld.Focus())
+        Feld.Text = Text
+        Assert.True(Feld.FindForm().SelectNextControl(Feld, True, True, True, True))
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>Klickt mit der Maus auf eine Zeile der Tabelle.</summary>
+    Private Sub Klicke(ByVal Tabelle As DataGrid, ByVal Zeile As Integer)
+        Assert.True(Tabelle.Visible AndAlso Tabelle.Enabled)
+        Dim Zelle As System.Drawing.Rectangle = Tabelle.GetCellBounds(Zeile, 1)
+        Dim Maus As New MouseEventArgs(MouseButtons.Left, 1, Zelle.X + 2, Zelle.Y + 2, 0)
+        For Each Ereignis In {"OnMouseDown", "OnMouseUp"}
+            GetType(Control).GetMethod(Ereignis, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Tabelle, {Maus})
+        Next
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>Die Zeilen, die die Tabelle zeigt: je Zeile die Texte der Spalten mit diesen Feldern.</summary>
+    Private Function Zeilen(ByVal Formular As Control, ByVal Name As String, ByVal ParamArray Felder() As String) As String()
+        Dim Tabelle As DataGrid = Element(Of DataGrid)(Formular, Name)
+        Dim Spalten As List(Of String) = Tabelle.TableStyles(0).GridColumnStyles.Cast(Of DataGridColumnStyle)().Select(Function(s) s.MappingName).ToList()
+        Dim Anzahl As Integer = CType(Tabelle.BindingContext(Tabelle.DataSource, Tabelle.DataMember), CurrencyManager).Count
+        Return (From Zeile In Enumerable.Range(0, Anzahl)
+                Select String.Join("|", From Feld In Felder Select Convert.ToString(Tabelle(Zeile, Spalten.IndexOf(Feld))))).ToArray()
+    End Function
+
+    ''' <summary>Drückt den Knopf erst, wenn die Antwort zurückgegeben ist (er öffnet selbst einen Dialog).</summary>
+    Private Function Spaeter(ByVal Dialog As Form, ByVal Aufschrift As String) As Boolean
+        Dialog.BeginInvoke(New Action(Sub() Dialoge.Druecke(Dialog, Aufschrift)))
+        Return True
+    End Function
+#End Region
+
+End Class
