@@ -90,9 +90,246 @@ Public Class PraeparatBearbeitenTests
         Assert.StartsWith("Das Präparat benötigt mindestens 1 zugeordneten Stoff/Potenz", Meldungen(2))
         Assert.Equal(0, CInt(Abfrage(mDatenbank, "SELECT COUNT(*) FROM OFFLINE_PRP")))
     End Sub
+
+    <Fact>
+    Public Sub AbbrechenVerwirftAlleAenderungenAmPraeparat()
+        Praeparat(0)
+        Using Fenster As KPAMain.KPAMainForm = Hauptfenster(mDatenbank)
+            Menue(Fenster, "Präparate")
+            Druecke(Fenster.SoldeNorForm, "BearbeitenButton")
+            Dim Edit As SoldeNor.KPAPraeparateEditForm = Fenster.KPAPraeparateEditForm
+            Assert.Equal({"D|6"}, Zeilen(Edit, "ZusammensetzungGrid", "POT_CODE", "ZUS_POT_HOEHE"))
+            Tippe(Edit, "ArtikelNummerTextBox", "B-2")
+            Klicke(Element(Of DataGrid)(Edit, "ZugeordneteMDGrid"), 0)
+            Druecke(Edit, "MasterdossierEntfernenButton")
+            Assert.Empty(Zeilen(Edit, "ZugeordneteMDGrid", "MDO_NUMMER"))
+
+            Druecke(Edit, "AbbrechenButton")
+            Assert.True(Fenster.SoldeNorForm.Visible)
+            Dim Daten As DataSet = Fenster.ZalteNia.MainDataSet
+            Assert.Equal("A-1", Daten.Tables("OFFLINE_PRP").Rows(0)("PRP_ART_NR"))
+            Assert.Equal(1, Daten.Tables("OFFLINE_PRAEP_MDS").Select("PRP_ID = 'P1'").Length)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FreigegebenesPraeparatWirdNurAngesehenUndGeschlossen()
+        Praeparat(2)
+        Using Fenster As KPAMain.KPAMainForm = Hauptfenster(mDatenbank)
+            Menue(Fenster, "Präparate")
+            Druecke(Fenster.SoldeNorForm, "AnsehenButton")
+            Dim Edit As SoldeNor.KPAPraeparateEditForm = Fenster.KPAPraeparateEditForm
+            Assert.Equal("Schliessen", Element(Of Button)(Edit, "SchliessenButton").Text)
+            Assert.False(Element(Of Control)(Edit, "SpeichernButton").Visible)
+            Assert.False(Element(Of Control)(Edit, "AllgemeinPanel").Enabled)
+            Druecke(Edit, "SchliessenButton")
+            Assert.Equal(KPAGlobals.KPAGlobals.MainModeEnumeration.PraeparatMode, Fenster.KPAGlobals.MainMode)
+            Assert.True(Fenster.SoldeNorForm.Visible)
+        End Using
+        Assert.True(IsDBNull(Abfrage(mDatenbank, "SELECT PRP_LAST_SAVED FROM OFFLINE_PRP")))
+    End Sub
+#End Region
+
+#Region "Einzelmittel: Stoff aus der Stoffliste"
+    <Fact>
+    Public Sub EinzelmittelUebernimmtDenStoffDerStofflisteErstNachDerFrageZurTherapierichtung()
+        Dim Meldungen As New List(Of String)
+        Using Fenster As KPAMain.KPAMainForm = Hauptfenster(mDatenbank)
+            Dim Edit As SoldeNor.KPAPraeparateEditForm = Neu(Fenster, True)
+            Waehle(Edit, "TherapierichtungComboBox", "Therapierichtung 11")
+            Using d As New Dialoge()
+                ' Ein "*" mitten im Suchtext meldet einen Fehler; Nein lässt die Liste offen, Abbrechen übernimmt nichts.
+                d.Mit(Function(f) Suche(f, "ar*ni")).Mit(Gelesen(Meldungen))
+                d.Mit(Function(f) Suche(f, "bel") AndAlso Spaeter(f, "Übernehmen")).Knopf("No")
+                d.Knopf("Abbrechen")
+                Druecke(Edit, "StoffAuswahlButton")
+                Assert.Equal({"Stoffliste", "Fehler!", "Stoffliste", "Stoff/Therapierichtung", "Stoffliste"}, d.Titel)
+            End Using
+            Assert.Equal("", Element(Of Control)(Edit, "StoffnameTextBox").Text)
+            Assert.False(Element(Of Control)(Edit, "StoffeBearbeitenInnerPanel").Enabled)
+
+            Using d As New Dialoge()
+                d.Mit(Function(f) Suche(f, "bel") AndAlso Spaeter(f, "Übernehmen")).Knopf("Yes")
+                Druecke(Edit, "StoffAuswahlButton")
+                Assert.True(d.AlleBeantwortet)
+            End Using
+            Assert.Equal("Bellis perennis", Element(Of Control)(Edit, "StoffnameTextBox").Text)
+            Assert.Equal("Bellis perennis", Element(Of Control)(Edit, "SachbezeichnungTextBox").Text)
+            Assert.True(Element(Of Control)(Edit, "StoffeBearbeitenInnerPanel").Enabled)
+            Assert.True(Fenster.Enabled)
+        End Using
+    End Sub
+#End Region
+
+#Region "Zusammensetzung"
+    <Fact>
+    Public Sub PotenzenWerdenImDialogGeprueftHinzugefuegtGeaendertUndEntfernt()
+        Dim Meldungen As New List(Of String), Zustaende As New List(Of String)
+        Using Fenster As KPAMain.KPAMainForm = Hauptfenster(mDatenbank)
+            Dim Edit As SoldeNor.KPAPraeparateEditForm = Neu(Fenster, True)
+            Kopf(Edit)
+            Using d As New Dialoge()
+                d.Mit(Function(f) Suche(f, "arn") AndAlso Spaeter(f, "Übernehmen"))
+                Druecke(Edit, "StoffAuswahlButton")
+                ' Ohne Speichern (Nein) kommt keine Potenz hinzu.
+                d.Knopf("No")
+                Druecke(Edit, "StoffHinzufügenButton")
+                Assert.Equal({"Stoffliste", "Potenz hinzufügen"}, d.Titel)
+            End Using
+            Assert.Empty(Zeilen(Edit, "ZusammensetzungGrid", "POT_CODE"))
+
+            Using d As New Dialoge()
+                d.Knopf("Yes")
+                d.Mit(Function(f)
+                          Waehle(f, "PotenzierungsartComboBox", "D")
+                          For Each Hoehe In {"2", "6"}
+                              Element(Of Control)(f, "PotenzhoeheTextBox").Text = Hoehe
+                              Zustaende.Add(Element(Of Control)(f, "StoffMessageLabel").Text & "|" & Element(Of Button)(f, "UebernehmenButton").Enabled)
+                          Next
+                          Return Spaeter(f, "Übernehmen")
+                      End Function)
+                d.Mit(Gelesen(Meldungen))
+                d.Mit(Function(f)
+                          Waehle(f, "QuellenangabeComboBox", "HAB")
+                          Waehle(f, "HerstellungsverfahrenComboBox", "Verfahren 1")
+                          Return Dialoge.Druecke(f, "Übernehmen")
+                      End Function)
+                Druecke(Edit, "StoffHinzufügenButton")
+                Assert.Equal({"Potenz hinzufügen", "Potenz - Neu", "Fehler!", "Potenz - Neu"}, d.Titel)
+            End Using
+            Assert.Equal({"Nicht meldefähig!|False", "Meldefähig|True"}, Zustaende)
+            Assert.Contains(" - Quellenangabe" & vbCrLf & " - Herstellvorschrift", Meldungen(0))
+            Assert.Equal({"Arnica montana|D|6|HAB|Verfahren 1"}, Zeilen(Edit, "ZusammensetzungGrid", "STB_NAME", "POT_CODE", "ZUS_POT_HOEHE", "QUA_NAME", "HVF_NAME"))
+            Assert.False(Element(Of Control)(Edit, "TherapierichtungComboBox").Enabled)
+
+            ' Abbrechen verwirft eine neue Potenz; Bearbeiten ändert die gewählte.
+            Using d As New Dialoge()
+                d.Knopf("Abbrechen")
+                Druecke(Edit, "StoffHinzufügenButton")
+                d.Mit(Function(f)
+                          Element(Of Control)(f, "PotenzhoeheTextBox").Text = "8"
+                          Return Dialoge.Druecke(f, "Übernehmen")
+                      End Function)
+                Druecke(Edit, "StoffBearbeitenButton")
+                Assert.Equal({"Potenz - Neu", "Potenz - Bearbeiten"}, d.Titel)
+            End Using
+            Assert.Equal({"D|8"}, Zeilen(Edit, "ZusammensetzungGrid", "POT_CODE", "ZUS_POT_HOEHE"))
+
+            Klicke(Element(Of DataGrid)(Edit, "ZusammensetzungGrid"), 0)
+            Druecke(Edit, "StoffEntfernenButton")
+            Assert.Empty(Zeilen(Edit, "ZusammensetzungGrid", "POT_CODE"))
+            Assert.True(Element(Of Control)(Edit, "TherapierichtungComboBox").Enabled)
+            Assert.True(Element(Of Control)(Edit, "StoffAuswahlButton").Enabled)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub KomplexmittelWaehltSeinenStoffImStoffdialogUndPrueftDieMenge()
+        Dim Zustaende As New List(Of String)
+        Using Fenster As KPAMain.KPAMainForm = Hauptfenster(mDatenbank)
+            Dim Edit As SoldeNor.KPAPraeparateEditForm = Neu(Fenster, False)
+            Kopf(Edit)
+            Tippe(Edit, "SachbezeichnungTextBox", "Globuli comp.")
+            Using d As New Dialoge()
+                d.Knopf("Yes").Mit(Function(f) Spaeter(f, "Auswählen..."))
+                d.Mit(Function(f) Suche(f, "arn") AndAlso Spaeter(f, "Übernehmen"))
+                d.Mit(Function(f)
+                          Zustaende.Add(Element(Of Control)(f, "StoffnameTextBox").Text)
+                          Waehle(f, "PotenzierungsartComboBox", "D")
+                          Element(Of Control)(f, "PotenzhoeheTextBox").Text = "6"
+                          Waehle(f, "UnitComboBox", "%")
+                          For Each Menge In {"150", "10"}
+                              Element(Of Control)(f, "MengeTextBox").Text = Menge
+                              Zustaende.Add(Element(Of Control)(f, "StoffMessageLabel").Text & "|" & Element(Of Control)(f, "MaxMengeLabel").Text)
+                          Next
+                          Waehle(f, "QuellenangabeComboBox", "HAB")
+                          Waehle(f, "HerstellungsverfahrenComboBox", "Verfahren 1")
+                          Return Dialoge.Druecke(f, "Übernehmen")
+                      End Function)
+                Druecke(Edit, "StoffHinzufügenButton")
+                Assert.Equal({"Stoff hinzufügen", "Stoff - Neu", "Stoffliste", "Stoff - Neu"}, d.Titel)
+            End Using
+            Assert.Equal({"Arnica montana", "Nicht meldefähig!|(max. 100 %)", "Meldefähig|(max. 100 %)"}, Zustaende)
+            Assert.Equal({"Arnica montana|D|6|10|%"}, Zeilen(Edit, "ZusammensetzungGrid", "STB_NAME", "POT_CODE", "ZUS_POT_HOEHE", "ZUS_MENGE", "ZUE_NAME"))
+        End Using
+    End Sub
+#End Region
+
+#Region "Masterdossiers und Präzisierungen"
+    <Fact>
+    Public Sub MasterdossiersDesFirmenbasisdossiersWerdenZugeordnetUndEntfernt()
+        Using Fenster As KPAMain.KPAMainForm = Hauptfenster(mDatenbank)
+            Dim Edit As SoldeNor.KPAPraeparateEditForm = Neu(Fenster, False)
+            Kopf(Edit)
+            Tippe(Edit, "SachbezeichnungTextBox", "Globuli comp.")
+            Dim Auswahl As SoldeNor.KPAMasterdossiersHinzufuegenForm = Fenster.KPAMasterdossierHinzufuegenForm
+            Dim Blatt As FarPoint.Win.Spread.SheetView = Element(Of FarPoint.Win.Spread.FpSpread)(Auswahl, "MasterdossierSpread").Sheets(0)
+            Using d As New Dialoge()
+                d.Knopf("Yes")
+                Druecke(Edit, "MasterdossierHinzufuegenButton")
+                Assert.Equal({"Masterdossier hinzufügen"}, d.Titel)
+            End Using
+            ' Nur das Masterdossier des gewählten Firmenbasisdossiers; Abbrechen und Übernehmen ohne Auswahl ordnen nichts zu.
+            Assert.True(Auswahl.Visible)
+            Assert.Equal(1, Blatt.Rows.Count)
+            Druecke(Auswahl, "AbbrechenButton")
+            Assert.True(Edit.Visible)
+            Druecke(Edit, "MasterdossierHinzufuegenButton")
+            Druecke(Auswahl, "UebernehmenButton")
+            Assert.Empty(Zeilen(Edit, "ZugeordneteMDGrid", "MDO_NUMMER"))
+
+            Druecke(Edit, "MasterdossierHinzufuegenButton")
+            Blatt.Models.Selection.SetSelection(0, -1, 1, -1)
+            Druecke(Auswahl, "UebernehmenButton")
+            Assert.True(Edit.Visible)
+            Assert.Equal({"MD-1|Arnica Urtinktur|Stoff"}, Zeilen(Edit, "ZugeordneteMDGrid", "MDO_NUMMER", "MDO_BENENN", "MDT_NAME"))
+            Druecke(Edit, "SpeichernButton")
+            Assert.Equal("M1", Abfrage(mDatenbank, "SELECT MDO_ID FROM OFFLINE_PRAEP_MDS"))
+
+            Klicke(Element(Of DataGrid)(Edit, "ZugeordneteMDGrid"), 0)
+            Druecke(Edit, "MasterdossierEntfernenButton")
+            Assert.Empty(Zeilen(Edit, "ZugeordneteMDGrid", "MDO_NUMMER"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PraezisierungenDerApplikationsartWerdenPerKlickZugeordnetUndEntfernt()
+        Using Fenster As KPAMain.KPAMainForm = Hauptfenster(mDatenbank)
+            Dim Edit As SoldeNor.KPAPraeparateEditForm = Neu(Fenster, False)
+            Kopf(Edit)
+            Tippe(Edit, "SachbezeichnungTextBox", "Globuli comp.")
+            Using d As New Dialoge()
+                d.Knopf("Yes")
+                Druecke(Edit, "GAFBearbeitenButton")
+                Assert.Equal({"Darreichungsform hinzufügen"}, d.Titel)
+            End Using
+            Assert.False(Element(Of Control)(Edit, "StoffMainPanel").Enabled)
+            Assert.Equal({"Tabletten", "Tropfen"}, Zeilen(Edit, "GAFVerfuegbarePraezGrid", "GAF_NAME"))
+            Klicke(Element(Of DataGrid)(Edit, "GAFVerfuegbarePraezGrid"), 0)
+            Klicke(Element(Of DataGrid)(Edit, "GAFVerfuegbarePraezGrid"), 0)
+            Assert.Equal({"Tabletten", "Tropfen"}, Zeilen(Edit, "GAFPraezGrid", "GAF_NAME"))
+            Assert.Empty(Zeilen(Edit, "GAFVerfuegbarePraezGrid", "GAF_NAME"))
+            ' Ein Klick auf eine zugeordnete Präzisierung entfernt sie.
+            Klicke(Element(Of DataGrid)(Edit, "GAFPraezGrid"), 0)
+            Assert.Equal({"Tropfen"}, Zeilen(Edit, "GAFPraezGrid", "GAF_NAME"))
+            Assert.Equal({"Tabletten"}, Zeilen(Edit, "GAFVerfuegbarePraezGrid", "GAF_NAME"))
+            Druecke(Edit, "GAFUebernehmenButton")
+            Assert.True(Element(Of Control)(Edit, "StoffMainPanel").Enabled)
+            Assert.False(Element(Of Control)(Edit, "GAFVerfuegbarePraezGrid").Visible)
+
+            Druecke(Edit, "SpeichernButton")
+            Assert.Equal(102, CInt(Abfrage(mDatenbank, "SELECT GAF_ID FROM OFFLINE_PRAEP_GFS")))
+        End Using
+    End Sub
 #End Region
 
 #Region "Hilfen"
+    ''' <summary>Tippt den Suchtext in die Stoffliste (eine Fehlermeldung dabei beantwortet der Test danach).</summary>
+    Private Function Suche(ByVal Liste As Form, ByVal Text As String) As Boolean
+        Liste.BeginInvoke(New Action(Sub() Element(Of Control)(Liste, "FilterTextBox").Text = Text))
+        Return True
+    End Function
+
     ''' <summary>Wählt Schulmedizin, Einnahme innerlich und das Firmenbasisdossier 123456.</summary>
     Private Sub Kopf(ByVal Edit As Form)
         Waehle(Edit, "TherapierichtungComboBox", "Schulmedizin")
@@ -112,6 +349,13 @@ Public Class PraeparatBearbeitenTests
         Ausfuehren(mDatenbank, "INSERT INTO STOFF_BEZEICHNUNG (STB_ID, STB_NAME) VALUES (?, ?)", "B" & STF_ID, Name)
         Ausfuehren(mDatenbank, "INSERT INTO STOFF (STF_ID, STB_ID, STS_ID, THR_ID, STF_MD_REQUIRED) VALUES (?, ?, 1, ?, 0)", STF_ID, "B" & STF_ID, THR_ID)
         Ausfuehren(mDatenbank, "INSERT INTO STOFF_SYNONYMS (STF_ID, STF_SYNS_INC, STF_SYNS_EXC) VALUES (?, ?, '')", STF_ID, "@" & Name)
+    End Sub
+
+    ''' <summary>Das Einzelmittel P1 "Arnica D6" mit diesem Status, mit Potenz D6 und Masterdossier MD-1.</summary>
+    Private Sub Praeparat(ByVal PST_ID As Integer)
+        Ausfuehren(mDatenbank, "INSERT INTO OFFLINE_PRP (PRP_ID, STF_ID, PRP_SACHBEZ, PRP_ART_NR, FBD_ID, PRT_ID, THR_ID, GAF_ID, PST_ID, PRP_VALIDIERT) VALUES ('P1', 'S1', 'Arnica D6', 'A-1', 'F1', 1, 1, 1, ?, 1)", PST_ID)
+        Ausfuehren(mDatenbank, "INSERT INTO OFFLINE_ZUS (ZUS_ID, PRP_ID, STF_ID, POT_ID, ZUS_POT_HOEHE, QUA_ID, HVF_ID) VALUES ('Z1', 'P1', 'S1', 2, 6, 2, 1)")
+        Ausfuehren(mDatenbank, "INSERT INTO OFFLINE_PRAEP_MDS (PRP_ID, MDO_ID) VALUES ('P1', 'M1')")
     End Sub
 
     ''' <summary>Präparate → Neu, die Frage nach Einzel- oder Komplexmittel beantwortet; gibt die Bearbeitung zurück.</summary>
