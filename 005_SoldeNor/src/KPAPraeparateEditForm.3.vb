@@ -300,6 +300,8 @@ Partial Public Class KPAPraeparateEditForm
                 ' does not take it into account.
                 If Not LastFBDID = Nothing Then
                     ZalteNia.MainDataSet.Tables("OFFLINE_PRP").Rows(Me.BindingManager.Position).Item("FBD_ID") = LastFBDID
+                    ' Mono does not refresh the bound combo box from a row written directly.
+                    FirmenbasisDossierComboBox.DataBindings("SelectedValue").ReadValue()
                 End If
             End If
 

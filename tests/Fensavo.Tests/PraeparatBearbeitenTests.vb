@@ -34,19 +34,23 @@ Public Class PraeparatBearbeitenTests
             Tippe(Edit, "SachbezeichnungTextBox", "Globuli")
             ' Eine andere Therapierichtung leert die Sachbezeichnung und bietet nur ihre Applikationsarten an.
             Waehle(Edit, "TherapierichtungComboBox", "Schulmedizin")
-            Assert.Equal("", Element(Of Control)(Edit, "SachbezeichnungTextBox").Text)
+            Assert.Equal("", Teil(Edit, "SachbezeichnungTextBox").Text)
             Assert.Equal({"Einnahme innerlich", "Anwendung äusserlich"}, Element(Of ComboBox)(Edit, "GalenischeFormComboBox").Items.Cast(Of DataRowView)().Select(Function(z) z("GAF_NAME")))
             Waehle(Edit, "GalenischeFormComboBox", "Einnahme innerlich")
-            Assert.True(Element(Of Control)(Edit, "GAFPraezMainPanel").Visible)
-            Assert.False(Element(Of Control)(Edit, "MDBearbeitenPanel").Enabled)
+            Assert.True(Teil(Edit, "GAFPraezMainPanel").Visible)
+            Assert.False(Teil(Edit, "MDBearbeitenPanel").Enabled)
             Waehle(Edit, "FirmenbasisDossierComboBox", "123456")
-            Assert.True(Element(Of Control)(Edit, "MDBearbeitenPanel").Enabled)
+            Assert.True(Teil(Edit, "MDBearbeitenPanel").Enabled)
             Tippe(Edit, "SachbezeichnungTextBox", "Globuli comp.")
             Tippe(Edit, "ArtikelNummerTextBox", "A-77")
 
             Druecke(Edit, "SchliessenButton")
             Assert.Equal(KPAGlobals.KPAGlobals.MainModeEnumeration.PraeparatMode, Fenster.KPAGlobals.MainMode)
             Assert.Equal("Globuli comp.|A-77|1|1|F1|2|0", Abfrage(mDatenbank, "SELECT PRP_SACHBEZ || '|' || PRP_ART_NR || '|' || THR_ID || '|' || GAF_ID || '|' || FBD_ID || '|' || PRT_ID || '|' || PST_ID FROM OFFLINE_PRP"))
+            ' Das nächste neue Präparat erhält dasselbe Firmenbasisdossier.
+            Neu(Fenster, False)
+            Assert.Equal("123456", Teil(Edit, "FirmenbasisDossierComboBox").Text)
+            Assert.True(Teil(Edit, "MDBearbeitenPanel").Enabled)
         End Using
     End Sub
 
@@ -120,8 +124,8 @@ Public Class PraeparatBearbeitenTests
             Druecke(Fenster.SoldeNorForm, "AnsehenButton")
             Dim Edit As SoldeNor.KPAPraeparateEditForm = Fenster.KPAPraeparateEditForm
             Assert.Equal("Schliessen", Element(Of Button)(Edit, "SchliessenButton").Text)
-            Assert.False(Element(Of Control)(Edit, "SpeichernButton").Visible)
-            Assert.False(Element(Of Control)(Edit, "AllgemeinPanel").Enabled)
+            Assert.False(Teil(Edit, "SpeichernButton").Visible)
+            Assert.False(Teil(Edit, "AllgemeinPanel").Enabled)
             Druecke(Edit, "SchliessenButton")
             Assert.Equal(KPAGlobals.KPAGlobals.MainModeEnumeration.PraeparatMode, Fenster.KPAGlobals.MainMode)
             Assert.True(Fenster.SoldeNorForm.Visible)
@@ -145,17 +149,17 @@ Public Class PraeparatBearbeitenTests
                 Druecke(Edit, "StoffAuswahlButton")
                 Assert.Equal({"Stoffliste", "Fehler!", "Stoffliste", "Stoff/Therapierichtung", "Stoffliste"}, d.Titel)
             End Using
-            Assert.Equal("", Element(Of Control)(Edit, "StoffnameTextBox").Text)
-            Assert.False(Element(Of Control)(Edit, "StoffeBearbeitenInnerPanel").Enabled)
+            Assert.Equal("", Teil(Edit, "StoffnameTextBox").Text)
+            Assert.False(Teil(Edit, "StoffeBearbeitenInnerPanel").Enabled)
 
             Using d As New Dialoge()
                 d.Mit(Function(f) Suche(f, "bel") AndAlso Spaeter(f, "Übernehmen")).Knopf("Yes")
                 Druecke(Edit, "StoffAuswahlButton")
                 Assert.True(d.AlleBeantwortet)
             End Using
-            Assert.Equal("Bellis perennis", Element(Of Control)(Edit, "StoffnameTextBox").Text)
-            Assert.Equal("Bellis perennis", Element(Of Control)(Edit, "SachbezeichnungTextBox").Text)
-            Assert.True(Element(Of Control)(Edit, "StoffeBearbeitenInnerPanel").Enabled)
+            Assert.Equal("Bellis perennis", Teil(Edit, "StoffnameTextBox").Text)
+            Assert.Equal("Bellis perennis", Teil(Edit, "SachbezeichnungTextBox").Text)
+            Assert.True(Teil(Edit, "StoffeBearbeitenInnerPanel").Enabled)
             Assert.True(Fenster.Enabled)
         End Using
     End Sub
@@ -183,8 +187,8 @@ Public Class PraeparatBearbeitenTests
                 d.Mit(Function(f)
                           Waehle(f, "PotenzierungsartComboBox", "D")
                           For Each Hoehe In {"2", "6"}
-                              Element(Of Control)(f, "PotenzhoeheTextBox").Text = Hoehe
-                              Zustaende.Add(Element(Of Control)(f, "StoffMessageLabel").Text & "|" & Element(Of Button)(f, "UebernehmenButton").Enabled)
+                              Teil(f, "PotenzhoeheTextBox").Text = Hoehe
+                              Zustaende.Add(Teil(f, "StoffMessageLabel").Text & "|" & Element(Of Button)(f, "UebernehmenButton").Enabled)
                           Next
                           Return Spaeter(f, "Übernehmen")
                       End Function)
@@ -200,14 +204,14 @@ Public Class PraeparatBearbeitenTests
             Assert.Equal({"Nicht meldefähig!|False", "Meldefähig|True"}, Zustaende)
             Assert.Contains(" - Quellenangabe" & vbCrLf & " - Herstellvorschrift", Meldungen(0))
             Assert.Equal({"Arnica montana|D|6|HAB|Verfahren 1"}, Zeilen(Edit, "ZusammensetzungGrid", "STB_NAME", "POT_CODE", "ZUS_POT_HOEHE", "QUA_NAME", "HVF_NAME"))
-            Assert.False(Element(Of Control)(Edit, "TherapierichtungComboBox").Enabled)
+            Assert.False(Teil(Edit, "TherapierichtungComboBox").Enabled)
 
             ' Abbrechen verwirft eine neue Potenz; Bearbeiten ändert die gewählte.
             Using d As New Dialoge()
                 d.Knopf("Abbrechen")
                 Druecke(Edit, "StoffHinzufügenButton")
                 d.Mit(Function(f)
-                          Element(Of Control)(f, "PotenzhoeheTextBox").Text = "8"
+                          Teil(f, "PotenzhoeheTextBox").Text = "8"
                           Return Dialoge.Druecke(f, "Übernehmen")
                       End Function)
                 Druecke(Edit, "StoffBearbeitenButton")
@@ -218,8 +222,8 @@ Public Class PraeparatBearbeitenTests
             Klicke(Element(Of DataGrid)(Edit, "ZusammensetzungGrid"), 0)
             Druecke(Edit, "StoffEntfernenButton")
             Assert.Empty(Zeilen(Edit, "ZusammensetzungGrid", "POT_CODE"))
-            Assert.True(Element(Of Control)(Edit, "TherapierichtungComboBox").Enabled)
-            Assert.True(Element(Of Control)(Edit, "StoffAuswahlButton").Enabled)
+            Assert.True(Teil(Edit, "TherapierichtungComboBox").Enabled)
+            Assert.True(Teil(Edit, "StoffAuswahlButton").Enabled)
         End Using
     End Sub
 
@@ -234,13 +238,13 @@ Public Class PraeparatBearbeitenTests
                 d.Knopf("Yes").Mit(Function(f) Spaeter(f, "Auswählen..."))
                 d.Mit(Function(f) Suche(f, "arn") AndAlso Spaeter(f, "Übernehmen"))
                 d.Mit(Function(f)
-                          Zustaende.Add(Element(Of Control)(f, "StoffnameTextBox").Text)
+                          Zustaende.Add(Teil(f, "StoffnameTextBox").Text)
                           Waehle(f, "PotenzierungsartComboBox", "D")
-                          Element(Of Control)(f, "PotenzhoeheTextBox").Text = "6"
+                          Teil(f, "PotenzhoeheTextBox").Text = "6"
                           Waehle(f, "UnitComboBox", "%")
                           For Each Menge In {"150", "10"}
-                              Element(Of Control)(f, "MengeTextBox").Text = Menge
-                              Zustaende.Add(Element(Of Control)(f, "StoffMessageLabel").Text & "|" & Element(Of Control)(f, "MaxMengeLabel").Text)
+                              Teil(f, "MengeTextBox").Text = Menge
+                              Zustaende.Add(Teil(f, "StoffMessageLabel").Text & "|" & Teil(f, "MaxMengeLabel").Text)
                           Next
                           Waehle(f, "QuellenangabeComboBox", "HAB")
                           Waehle(f, "HerstellungsverfahrenComboBox", "Verfahren 1")
@@ -285,6 +289,13 @@ Public Class PraeparatBearbeitenTests
             Assert.Equal({"MD-1|Arnica Urtinktur|Stoff"}, Zeilen(Edit, "ZugeordneteMDGrid", "MDO_NUMMER", "MDO_BENENN", "MDT_NAME"))
             Druecke(Edit, "SpeichernButton")
             Assert.Equal("M1", Abfrage(mDatenbank, "SELECT MDO_ID FROM OFFLINE_PRAEP_MDS"))
+            ' Ein anderes Firmenbasisdossier löst die Masterdossiers des bisherigen; angeboten wird dann seines.
+            Waehle(Edit, "FirmenbasisDossierComboBox", "654321")
+            Assert.Empty(Zeilen(Edit, "ZugeordneteMDGrid", "MDO_NUMMER"))
+            Druecke(Edit, "MasterdossierHinzufuegenButton")
+            Blatt.Models.Selection.SetSelection(0, -1, 1, -1)
+            Druecke(Auswahl, "UebernehmenButton")
+            Assert.Equal({"MD-2"}, Zeilen(Edit, "ZugeordneteMDGrid", "MDO_NUMMER"))
 
             Klicke(Element(Of DataGrid)(Edit, "ZugeordneteMDGrid"), 0)
             Druecke(Edit, "MasterdossierEntfernenButton")
@@ -303,7 +314,7 @@ Public Class PraeparatBearbeitenTests
                 Druecke(Edit, "GAFBearbeitenButton")
                 Assert.Equal({"Darreichungsform hinzufügen"}, d.Titel)
             End Using
-            Assert.False(Element(Of Control)(Edit, "StoffMainPanel").Enabled)
+            Assert.False(Teil(Edit, "StoffMainPanel").Enabled)
             Assert.Equal({"Tabletten", "Tropfen"}, Zeilen(Edit, "GAFVerfuegbarePraezGrid", "GAF_NAME"))
             Klicke(Element(Of DataGrid)(Edit, "GAFVerfuegbarePraezGrid"), 0)
             Klicke(Element(Of DataGrid)(Edit, "GAFVerfuegbarePraezGrid"), 0)
@@ -314,8 +325,8 @@ Public Class PraeparatBearbeitenTests
             Assert.Equal({"Tropfen"}, Zeilen(Edit, "GAFPraezGrid", "GAF_NAME"))
             Assert.Equal({"Tabletten"}, Zeilen(Edit, "GAFVerfuegbarePraezGrid", "GAF_NAME"))
             Druecke(Edit, "GAFUebernehmenButton")
-            Assert.True(Element(Of Control)(Edit, "StoffMainPanel").Enabled)
-            Assert.False(Element(Of Control)(Edit, "GAFVerfuegbarePraezGrid").Visible)
+            Assert.True(Teil(Edit, "StoffMainPanel").Enabled)
+            Assert.False(Teil(Edit, "GAFVerfuegbarePraezGrid").Visible)
 
             Druecke(Edit, "SpeichernButton")
             Assert.Equal(102, CInt(Abfrage(mDatenbank, "SELECT GAF_ID FROM OFFLINE_PRAEP_GFS")))
@@ -326,7 +337,7 @@ Public Class PraeparatBearbeitenTests
 #Region "Hilfen"
     ''' <summary>Tippt den Suchtext in die Stoffliste (eine Fehlermeldung dabei beantwortet der Test danach).</summary>
     Private Function Suche(ByVal Liste As Form, ByVal Text As String) As Boolean
-        Liste.BeginInvoke(New Action(Sub() Element(Of Control)(Liste, "FilterTextBox").Text = Text))
+        Liste.BeginInvoke(New Action(Sub() Teil(Liste, "FilterTextBox").Text = Text))
         Return True
     End Function
 
@@ -373,6 +384,10 @@ Public Class PraeparatBearbeitenTests
         Return Fenster.KPAPraeparateEditForm
     End Function
 
+    Private Function Teil(ByVal Formular As Control, ByVal Name As String) As Control
+        Return Element(Of Control)(Formular, Name)
+    End Function
+
     ''' <summary>Wählt wie ein Benutzer einen Eintrag der Liste.</summary>
     Private Sub Waehle(ByVal Formular As Control, ByVal Name As String, ByVal Text As String)
         Dim Liste As ComboBox = Element(Of ComboBox)(Formular, Name)
@@ -384,7 +399,7 @@ Public Class PraeparatBearbeitenTests
 
     ''' <summary>Tippt den Text in das Feld und verlässt es (die Bindung übernimmt ihn beim Verlassen).</summary>
     Private Sub Tippe(ByVal Formular As Control, ByVal Name As String, ByVal Text As String)
-        Dim Feld As Control = Element(Of Control)(Formular, Name)
+        Dim Feld As Control = Teil(Formular, Name)
         Assert.True(Feld.Focus())
         Feld.Text = Text
         Assert.True(Feld.FindForm().SelectNextControl(Feld, True, True, True, True))
