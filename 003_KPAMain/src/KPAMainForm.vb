@@ -453,6 +453,16 @@ Public Class KPAMainForm
 #End Region
 
 #Region "Eigene Methoden"
+    Private Sub RelationenLoesen(ByVal Behaelter As Control)
+        For Each Steuerelement As Control In Behaelter.Controls
+            Dim Raster As DataGrid = TryCast(Steuerelement, DataGrid)
+            If Raster IsNot Nothing AndAlso Raster.DataMember.Contains(".") Then
+                Raster.DataMember = Me.ZalteNia.MainDataSet.Relations(Raster.DataMember.Split("."c)(1)).ChildTable.TableName
+            End If
+            RelationenLoesen(Steuerelement)
+        Next
+    End Sub
+
     ''' <summary>
     ''' Shows only the child form that belongs to the current MainMode and hides all others. A
     ''' mode with no Case here leaves visibility unchanged.
@@ -540,6 +550,14 @@ Public Class KPAMainForm
                     Next
 
             End Select
+
+            ' Mono's DataGrid fails when the parent row of its relation moves to one with more child rows
+            ' (it rebuilds its rows only after the move): outside the edit screens the edit form's relation
+            ' grids show their child tables, and its FormatForm binds the relations again.
+            If Me.KPAGlobals.MainMode = Global.KPAGlobals.KPAGlobals.MainModeEnumeration.PraeparatMode OrElse _
+                Me.KPAGlobals.MainMode = Global.KPAGlobals.KPAGlobals.MainModeEnumeration.NothingSelectedMode Then
+                RelationenLoesen(Me.KPAPraeparateEditForm)
+            End If
 
             'Enable or disable the hauptmenu
             Select Case Me.KPAGlobals.MainMode
