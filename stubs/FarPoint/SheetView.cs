@@ -452,7 +452,8 @@ namespace FarPoint.Win.Spread
 
         void OnSelectionChanged(object sender, EventArgs e) => Owner?.OnSelectionChanged(this);
 
-        public CellRange[] GetSelections() => selection.ToArray();
+        // A selected row that the data no longer has is not reported (the sheet may hear of its removal last).
+        public CellRange[] GetSelections() => Array.FindAll(selection.ToArray(), r => r.Row < ModelCount);
         public int SelectionCount => selection.Count;
         public void ClearSelection() => selection.ClearSelection();
         #endregion
