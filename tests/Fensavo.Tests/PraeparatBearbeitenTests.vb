@@ -97,28 +97,39 @@ Public Class PraeparatBearbeitenTests
 
     <Fact>
     Public Sub AbbrechenVerwirftAlleAenderungenAmPraeparat()
-        Praeparat(0)
         Using Fenster As KPAMain.KPAMainForm = Hauptfenster(mDatenbank)
-            Menue(Fenster, "Präparate")
-            Druecke(Fenster.SoldeNorForm, "BearbeitenButton")
-            Dim Edit As SoldeNor.KPAPraeparateEditForm = Fenster.KPAPraeparateEditForm
-            Assert.Equal({"D|6"}, Zeilen(Edit, "ZusammensetzungGrid", "POT_CODE", "ZUS_POT_HOEHE"))
-            Tippe(Edit, "ArtikelNummerTextBox", "B-2")
-            Klicke(Element(Of DataGrid)(Edit, "ZugeordneteMDGrid"), 0)
-            Druecke(Edit, "MasterdossierEntfernenButton")
-            Assert.Empty(Zeilen(Edit, "ZugeordneteMDGrid", "MDO_NUMMER"))
+            ' Ein neues Präparat verschwindet wieder aus der (leeren) Liste.
+            Dim Edit As SoldeNor.KPAPraeparateEditForm = Neu(Fenster, False)
+            Kopf(Edit)
+            Tippe(Edit, "SachbezeichnungTextBox", "Globuli")
+            Druecke(Edit, "AbbrechenButton")
+            Assert.True(Fenster.SoldeNorForm.Visible)
+            Assert.Equal(0, Fenster.ZalteNia.MainDataSet.Tables("OFFLINE_PRP").Rows.Count)
 
+            ' Nach dem Speichern verwirft Abbrechen die späteren Änderungen, auch die Masterdossiers.
+            Neu(Fenster, False)
+            Kopf(Edit)
+            Tippe(Edit, "SachbezeichnungTextBox", "Globuli comp.")
+            Tippe(Edit, "ArtikelNummerTextBox", "A-1")
+            Druecke(Edit, "SpeichernButton")
+            Tippe(Edit, "ArtikelNummerTextBox", "B-2")
+            Druecke(Edit, "MasterdossierHinzufuegenButton")
+            Element(Of FarPoint.Win.Spread.FpSpread)(Fenster.KPAMasterdossierHinzufuegenForm, "MasterdossierSpread").Sheets(0).Models.Selection.SetSelection(0, -1, 1, -1)
+            Druecke(Fenster.KPAMasterdossierHinzufuegenForm, "UebernehmenButton")
+            Assert.Equal({"MD-1"}, Zeilen(Edit, "ZugeordneteMDGrid", "MDO_NUMMER"))
             Druecke(Edit, "AbbrechenButton")
             Assert.True(Fenster.SoldeNorForm.Visible)
             Dim Daten As DataSet = Fenster.ZalteNia.MainDataSet
             Assert.Equal("A-1", Daten.Tables("OFFLINE_PRP").Rows(0)("PRP_ART_NR"))
-            Assert.Equal(1, Daten.Tables("OFFLINE_PRAEP_MDS").Select("PRP_ID = 'P1'").Length)
+            Assert.Equal(0, Daten.Tables("OFFLINE_PRAEP_MDS").Rows.Count)
         End Using
+        Assert.Equal("A-1", Abfrage(mDatenbank, "SELECT PRP_ART_NR FROM OFFLINE_PRP"))
     End Sub
 
     <Fact>
     Public Sub FreigegebenesPraeparatWirdNurAngesehenUndGeschlossen()
-        Praeparat(2)
+        Ausfuehren(mDatenbank, "INSERT INTO OFFLINE_PRP (PRP_ID, STF_ID, PRP_SACHBEZ, FBD_ID, PRT_ID, THR_ID, GAF_ID, PST_ID) VALUES ('P1', 'S1', 'Arnica D6', 'F1', 1, 1, 1, 2)")
+        Ausfuehren(mDatenbank, "INSERT INTO OFFLINE_ZUS (ZUS_ID, PRP_ID, STF_ID, POT_ID, ZUS_POT_HOEHE, QUA_ID, HVF_ID) VALUES ('Z1', 'P1', 'S1', 2, 6, 2, 1)")
         Using Fenster As KPAMain.KPAMainForm = Hauptfenster(mDatenbank)
             Menue(Fenster, "Präparate")
             Druecke(Fenster.SoldeNorForm, "AnsehenButton")
@@ -360,13 +371,6 @@ Public Class PraeparatBearbeitenTests
         Ausfuehren(mDatenbank, "INSERT INTO STOFF_BEZEICHNUNG (STB_ID, STB_NAME) VALUES (?, ?)", "B" & STF_ID, Name)
         Ausfuehren(mDatenbank, "INSERT INTO STOFF (STF_ID, STB_ID, STS_ID, THR_ID, STF_MD_REQUIRED) VALUES (?, ?, 1, ?, 0)", STF_ID, "B" & STF_ID, THR_ID)
         Ausfuehren(mDatenbank, "INSERT INTO STOFF_SYNONYMS (STF_ID, STF_SYNS_INC, STF_SYNS_EXC) VALUES (?, ?, '')", STF_ID, "@" & Name)
-    End Sub
-
-    ''' <summary>Das Einzelmittel P1 "Arnica D6" mit diesem Status, mit Potenz D6 und Masterdossier MD-1.</summary>
-    Private Sub Praeparat(ByVal PST_ID As Integer)
-        Ausfuehren(mDatenbank, "INSERT INTO OFFLINE_PRP (PRP_ID, STF_ID, PRP_SACHBEZ, PRP_ART_NR, FBD_ID, PRT_ID, THR_ID, GAF_ID, PST_ID, PRP_VALIDIERT) VALUES ('P1', 'S1', 'Arnica D6', 'A-1', 'F1', 1, 1, 1, ?, 1)", PST_ID)
-        Ausfuehren(mDatenbank, "INSERT INTO OFFLINE_ZUS (ZUS_ID, PRP_ID, STF_ID, POT_ID, ZUS_POT_HOEHE, QUA_ID, HVF_ID) VALUES ('Z1', 'P1', 'S1', 2, 6, 2, 1)")
-        Ausfuehren(mDatenbank, "INSERT INTO OFFLINE_PRAEP_MDS (PRP_ID, MDO_ID) VALUES ('P1', 'M1')")
     End Sub
 
     ''' <summary>Präparate → Neu, die Frage nach Einzel- oder Komplexmittel beantwortet; gibt die Bearbeitung zurück.</summary>
