@@ -178,6 +178,28 @@ Public Class PraeparatlisteTests
     End Sub
 
     <Fact>
+    Public Sub FehlgeschlageneFreigabeWirdGanzZurueckgenommenUndBerichtet()
+        Ausfuehren(mDatenbank, "CREATE TRIGGER MasterdossierGesperrt BEFORE UPDATE ON OFFLINE_MDO BEGIN SELECT RAISE(ABORT, 'gesperrt'); END")
+        Using Fenster As KPAMain.KPAMainForm = Hauptfenster(mDatenbank)
+            Dim Liste As SoldeNor.SoldeNorForm = Praeparateliste(Fenster)
+            Waehle(Liste, "Arnica D12")
+            Dim Bericht As String = Nothing
+            Using d As New Dialoge()
+                d.Knopf("Yes").Knopf("OK").Knopf("OK")
+                d.Mit(Function(f)
+                          Bericht = Element(Of Control)(f, "MessageTextBox").Text
+                          Return Dialoge.Druecke(f, "Schliessen")
+                      End Function)
+                Druecke(Liste, "FreigebenButton")
+                Assert.Equal({"Präparate freigeben", "Fehler!", "Fehler!", "Präparate freigeben"}, d.Titel)
+            End Using
+            Assert.Equal("Bei der Freigabe folgender Präparate ist ein Fehler aufgetreten:" & vbCrLf & vbTab & "- Arnica D12" & vbCrLf & vbCrLf, Bericht)
+            Assert.Equal({"Arnica D12|Neu", "Belladonna|Neu"}, Zeilen(Liste, "Sachbezeichnung", "Status"))
+        End Using
+        Assert.Equal(0L, Abfrage(mDatenbank, "SELECT PST_ID FROM OFFLINE_PRP WHERE PRP_ID = ?", "P1"))
+    End Sub
+
+    <Fact>
     Public Sub KopierenLegtEinNeuesPraeparatMitZusammensetzungFormenUndMasterdossiersAn()
         Ausfuehren(mDatenbank, "UPDATE OFFLINE_PRP SET PST_ID = ?, PRP_VALIDIERT = ?, PRP_FIRST_EXPORTED = ? WHERE PRP_ID = ?", 3, 1, "2020-01-02 00:00:00.000", "P1")
         Using Fenster As KPAMain.KPAMainForm = Hauptfenster(mDatenbank)
