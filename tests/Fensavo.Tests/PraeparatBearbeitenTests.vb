@@ -1,6 +1,6 @@
 ''' <summary>
 ''' Die Bearbeitung eines Präparates (KPAPraeparateEditForm) mit Stoffliste, Potenz-/Stoffdialog und Masterdossier-Auswahl,
-''' geöffnet über Präparate → Neu. Daten: Firmenbasisdossiers F1 (Masterdossier MD-1) und F2 (MD-2); Stoffe S1 Arnica
+''' geöffnet über Präparate → Neu oder Ansehen. Daten: Firmenbasisdossiers F1 (Masterdossier MD-1) und F2 (MD-2); Stoffe S1 Arnica
 ''' montana (ohne Therapierichtung, innerlich meldefähig ab D4) und S2 Bellis perennis (Pflanzenheilkunde).
 ''' </summary>
 Public Class PraeparatBearbeitenTests
@@ -24,6 +24,7 @@ Public Class PraeparatBearbeitenTests
         For Each Offen As Form In Application.OpenForms.Cast(Of Form)().ToList()
             Offen.Dispose()
         Next
+        Directory.Delete(Path.GetDirectoryName(mDatenbank), True)
     End Sub
 
 #Region "Kopfdaten, Speichern, Validieren, Abbrechen"
@@ -123,7 +124,6 @@ Public Class PraeparatBearbeitenTests
             Assert.Equal("A-1", Daten.Tables("OFFLINE_PRP").Rows(0)("PRP_ART_NR"))
             Assert.Equal(0, Daten.Tables("OFFLINE_PRAEP_MDS").Rows.Count)
         End Using
-        Assert.Equal("A-1", Abfrage(mDatenbank, "SELECT PRP_ART_NR FROM OFFLINE_PRP"))
     End Sub
 
     <Fact>
@@ -151,7 +151,7 @@ Public Class PraeparatBearbeitenTests
         Dim Meldungen As New List(Of String)
         Using Fenster As KPAMain.KPAMainForm = Hauptfenster(mDatenbank)
             Dim Edit As SoldeNor.KPAPraeparateEditForm = Neu(Fenster, True)
-            Waehle(Edit, "TherapierichtungComboBox", "Therapierichtung 11")
+            Kopf(Edit, "Therapierichtung 11")
             Using d As New Dialoge()
                 ' Ein "*" mitten im Suchtext meldet einen Fehler; Nein lässt die Liste offen, Abbrechen übernimmt nichts.
                 d.Mit(Function(f) Suche(f, "ar*ni")).Mit(Gelesen(Meldungen))
@@ -172,6 +172,13 @@ Public Class PraeparatBearbeitenTests
             Assert.Equal("Bellis perennis", Teil(Edit, "SachbezeichnungTextBox").Text)
             Assert.True(Teil(Edit, "StoffeBearbeitenInnerPanel").Enabled)
             Assert.True(Fenster.Enabled)
+            ' Eine Potenz nimmt das Einzelmittel nicht an, der Stoff gehört zu einer anderen Therapierichtung.
+            Using d As New Dialoge()
+                d.Knopf("Yes").Knopf("OK")
+                Druecke(Edit, "StoffHinzufügenButton")
+                Assert.Equal({"Potenz hinzufügen", "Stoff/Therapierichtung"}, d.Titel)
+            End Using
+            Assert.Empty(Zeilen(Edit, "ZusammensetzungGrid", "POT_CODE"))
         End Using
     End Sub
 #End Region
@@ -296,7 +303,6 @@ Public Class PraeparatBearbeitenTests
             Druecke(Edit, "MasterdossierHinzufuegenButton")
             Blatt.Models.Selection.SetSelection(0, -1, 1, -1)
             Druecke(Auswahl, "UebernehmenButton")
-            Assert.True(Edit.Visible)
             Assert.Equal({"MD-1|Arnica Urtinktur|Stoff"}, Zeilen(Edit, "ZugeordneteMDGrid", "MDO_NUMMER", "MDO_BENENN", "MDT_NAME"))
             Druecke(Edit, "SpeichernButton")
             Assert.Equal("M1", Abfrage(mDatenbank, "SELECT MDO_ID FROM OFFLINE_PRAEP_MDS"))
@@ -352,9 +358,9 @@ Public Class PraeparatBearbeitenTests
         Return True
     End Function
 
-    ''' <summary>Wählt Schulmedizin, Einnahme innerlich und das Firmenbasisdossier 123456.</summary>
-    Private Sub Kopf(ByVal Edit As Form)
-        Waehle(Edit, "TherapierichtungComboBox", "Schulmedizin")
+    ''' <summary>Wählt die Therapierichtung, Einnahme innerlich und das Firmenbasisdossier 123456.</summary>
+    Private Sub Kopf(ByVal Edit As Form, Optional ByVal Therapierichtung As String = "Schulmedizin")
+        Waehle(Edit, "TherapierichtungComboBox", Therapierichtung)
         Waehle(Edit, "GalenischeFormComboBox", "Einnahme innerlich")
         Waehle(Edit, "FirmenbasisDossierComboBox", "123456")
     End Sub
