@@ -12,7 +12,6 @@ Public Class DateiMenueTests
         For Each Offen As Form In Application.OpenForms.Cast(Of Form)().ToList()
             Offen.Dispose()
         Next
-        Directory.Delete(mOrdner, True)
     End Sub
 
     <Fact>
@@ -209,9 +208,15 @@ Public Class DateiMenueTests
                "<MSG_DISPLAY_TEXT>" & Anzeige & "</MSG_DISPLAY_TEXT></MSG_DISPLAY>"
     End Function
 
-    ''' <summary>Beantwortet einen Datei-Dialog (unter Mono ein Formular): Dateiname eintragen, Öffnen bzw. Speichern.</summary>
+    ''' <summary>
+    ''' Beantwortet einen Datei-Dialog (unter Mono ein Formular): in den Ordner der Datei wechseln, Dateiname eintragen,
+    ''' Öffnen bzw. Speichern. Mono öffnet den Dialog im zuletzt benutzten Ordner (in ~/.mono gemerkt) und lehnt jede
+    ''' Datei ab, solange dieser Ordner fehlt.
+    ''' </summary>
     Private Shared Function Waehle(ByVal Datei As String) As Func(Of Form, Boolean)
         Return Function(f)
+                   Dim Ansicht As Control = f.Controls.Cast(Of Control)().Single(Function(c) c.GetType().Name = "MWFFileView")
+                   Ansicht.GetType().GetMethod("ChangeDirectory", {GetType(Object), GetType(String)}).Invoke(Ansicht, {Nothing, Path.GetDirectoryName(Datei)})
                    f.Controls.OfType(Of ComboBox)().Single(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = Datei
                    Return Dialoge.Druecke(f, "Open") OrElse Dialoge.Druecke(f, "Save")
                End Function
