@@ -456,7 +456,7 @@ Public Class KPAMainForm
     Private Sub RelationenLoesen(ByVal Behaelter As Control)
         For Each Steuerelement As Control In Behaelter.Controls
             Dim Raster As DataGrid = TryCast(Steuerelement, DataGrid)
-            If Raster IsNot Nothing AndAlso Raster.DataMember.Contains(".") Then
+            If Raster IsNot Nothing AndAlso InStr(Raster.DataMember, ".") > 0 Then
                 Raster.DataMember = Me.ZalteNia.MainDataSet.Relations(Raster.DataMember.Split("."c)(1)).ChildTable.TableName
             End If
             RelationenLoesen(Steuerelement)
