@@ -87,8 +87,7 @@ Public Class HauptmenueTests
     ''' Mono nie als Visible; ob FormatForm ihn zeigt, sagt Available.
     ''' </summary>
     Friend Shared Sub Datei(ByVal Fenster As Form, ByVal Aufschrift As String)
-        DateiEintraege(Fenster).First(Function(i) i.Text.Replace("...", "").Trim() = Aufschrift).PerformClick()
-        Application.DoEvents()
+        Menue(Fenster, "Datei", Aufschrift)
     End Sub
 
     Private Shared Function DateiEintraege(ByVal Fenster As Form) As IEnumerable(Of ToolStripItem)

@@ -28,7 +28,7 @@ Public Module Programm
         Dim Eintraege As ToolStripItemCollection = Element(Of MenuStrip)(Fenster, "MainMenu").Items
         Dim Eintrag As ToolStripMenuItem = Nothing
         For Each Aufschrift As String In Pfad
-            Eintrag = Eintraege.OfType(Of ToolStripMenuItem)().First(Function(i) i.Visible AndAlso i.Text.Replace("&", "").Replace("...", "").Trim() = Aufschrift)
+            Eintrag = Eintraege.OfType(Of ToolStripMenuItem)().First(Function(i) i.Available AndAlso i.Text.Replace("&", "").Replace("...", "").Trim() = Aufschrift)
             Eintraege = Eintrag.DropDownItems
         Next
         Eintrag.PerformClick()
