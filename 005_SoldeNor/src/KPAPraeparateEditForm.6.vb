@@ -178,17 +178,13 @@ Partial Public Class KPAPraeparateEditForm
     Private mRelationMember As New Dictionary(Of DataGrid, String)
 
     ''' <summary>
-    ''' Bindet ein Grid über eine Relation von OFFLINE_PRP. Mono kann das nicht, solange OFFLINE_PRP keine Zeile
-    ''' hat (es liest dabei die aktuelle Zeile der Eltern-Tabelle); bis dahin zeigt das Grid die Kind-Tabelle der
-    ''' Relation, und RelationenBinden bindet es, sobald FormatForm ein Präparat öffnet.
+    ''' Merkt sich die Relation von OFFLINE_PRP, über die ein Grid bindet. Mono kann nicht über eine Relation binden,
+    ''' solange OFFLINE_PRP keine Zeile hat, und sein Grid scheitert, wenn die Liste zu einem Präparat mit mehr
+    ''' Kind-Zeilen wandert: bis FormatForm ein Präparat öffnet (RelationenBinden), zeigt das Grid die Kind-Tabelle.
     ''' </summary>
     Private Sub RelationBinden(ByVal DataGrid As DataGrid, ByVal Member As String)
         mRelationMember(DataGrid) = Member
-        If mZalteNia.MainDataSet.Tables("OFFLINE_PRP").Rows.Count > 0 Then
-            DataGrid.DataMember = Member
-        Else
-            DataGrid.DataMember = mZalteNia.MainDataSet.Relations(Member.Split("."c)(1)).ChildTable.TableName
-        End If
+        DataGrid.DataMember = mZalteNia.MainDataSet.Relations(Member.Split("."c)(1)).ChildTable.TableName
     End Sub
 
     Private Sub RelationenBinden()
