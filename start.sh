@@ -6,6 +6,5 @@ cd "$(dirname "$0")"
 [ -f bin/WelvoRia.exe ] || dotnet build Fensavo.sln -nologo -v q
 [ -f bin/Fensavo.mdb ] && [ -f bin/KPAOfflineIni.xml ] || ./install.sh "${1:-1031}"
 cd bin
-export MONO_IOMAP=all
 if [ -n "${DISPLAY:-}" ]; then exec mono WelvoRia.exe; fi
 exec xvfb-run -a -s "-screen 0 1280x1024x24" mono WelvoRia.exe

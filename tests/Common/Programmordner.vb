@@ -33,7 +33,6 @@ Public Module Programmordner
         Dim Info As New ProcessStartInfo("mono", Programm & " " & Argumente)
         Info.WorkingDirectory = Ordner
         Info.UseShellExecute = False
-        Info.EnvironmentVariables("MONO_IOMAP") = "all"
         Using Prozess As Process = Process.Start(Info)
             If Not Prozess.WaitForExit(120000) Then
                 Prozess.Kill()

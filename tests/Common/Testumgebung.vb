@@ -27,7 +27,8 @@ Public Module Testumgebung
     End Function
 
     ''' <summary>
-    ''' Schreibt KPAOfflineIni.xml neben das Programm: die Vorlage, mit dieser Datenbank und diesem Datenbanktyp.
+    ''' Schreibt KPAOfflineIni.xml neben das Programm: die Vorlage, mit dieser Datenbank und diesem Datenbanktyp, und
+    ''' legt wie install.sh den Exportordner an, den sie nennt.
     ''' </summary>
     Public Sub SchreibeEinstellungen(ByVal DBPfad As String, Optional ByVal DatenbankTyp As String = "Access")
         Dim Ziel As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "KPAOfflineIni.xml")
@@ -35,8 +36,8 @@ Public Module Testumgebung
         Dim Ini As New XMLInIReader.XMLIniReader(Ziel)
         Ini.SetCustomIniAttribute("DBVerbindung", "AccessDBPfad", "value", DBPfad)
         Ini.SetCustomIniAttribute("DBVerbindung", "DatenbankTyp", "value", DatenbankTyp)
-        Ini.SetCustomIniAttribute("Pfade", "WordTemplatePath", "value", Path.Combine(BinOrdner(), "Vorlagen") & Path.DirectorySeparatorChar)
         Ini.Save()
+        Directory.CreateDirectory(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Export"))
     End Sub
 
 End Module

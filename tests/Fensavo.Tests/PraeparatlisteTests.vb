@@ -218,8 +218,10 @@ Public Class PraeparatlisteTests
     Public Sub WordExportFuelltDieVorlageUndSpeichertImExportordner()
         Ausfuehren(mDatenbank, "INSERT INTO OFFLINE_ZUS (ZUS_ID, PRP_ID, STF_ID, POT_ID, ZUS_POT_HOEHE, ZUS_MENGE, ZUE_ID, QUA_ID, HVF_ID, ZUS_PRAEZIS, ZUS_PRAEZIS_2) VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?)",
                    "Z2", "P1", "S1", 2, 30, 2, 11, 2, 1, "Blüten", "frisch")
-        Dim Ausgabe As String = Directory.CreateDirectory(Path.Combine(Path.GetDirectoryName(mDatenbank), "Export")).FullName
-        Using Fenster As KPAMain.KPAMainForm = HauptfensterMit(Ausgabe & Path.DirectorySeparatorChar, Nothing)
+        ' Vorlage und Exportordner, wie die installierten Einstellungen sie nennen (relativ zum Programmordner).
+        Dim Datei As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Export", "Arnica D12.doc")
+        File.Delete(Datei)
+        Using Fenster As KPAMain.KPAMainForm = Hauptfenster(mDatenbank)
             Dim Liste As SoldeNor.SoldeNorForm = Praeparateliste(Fenster)
             Waehle(Liste, "Arnica D12")
             Using d As New Dialoge()
@@ -229,7 +231,8 @@ Public Class PraeparatlisteTests
             End Using
         End Using
         ' Der Dateiname ist die Sachbezeichnung; je Stoff ein Block aus Stoffzeile und Präzisierungen.
-        Dim Dokument As String() = File.ReadAllLines(Path.Combine(Ausgabe, "Arnica D12.doc"))
+        Dim Dokument As String() = File.ReadAllLines(Datei)
+        File.Delete(Datei)
         Assert.Contains("Stoffname = Arnica", Dokument)
         Assert.Contains("GalenischeForm = Tabletten", Dokument)
         Assert.Contains("| Sachbezeichnung | Arnica D12 |", Dokument)
@@ -242,7 +245,7 @@ Public Class PraeparatlisteTests
     <Fact>
     Public Sub WordExportOhneVorlageMeldetDieFehlendeVorlage()
         Dim Vorlagen As String = Directory.CreateDirectory(Path.Combine(Path.GetDirectoryName(mDatenbank), "Vorlagen")).FullName & Path.DirectorySeparatorChar
-        Using Fenster As KPAMain.KPAMainForm = HauptfensterMit(Path.GetDirectoryName(mDatenbank), Vorlagen)
+        Using Fenster As KPAMain.KPAMainForm = HauptfensterMit(Vorlagen)
             Dim Liste As SoldeNor.SoldeNorForm = Praeparateliste(Fenster)
             Dim Meldung As String = Nothing
             Using d As New Dialoge()
@@ -259,14 +262,11 @@ Public Class PraeparatlisteTests
     End Sub
 
 #Region "Hilfen"
-    ''' <summary>
-    ''' Startet wie Hauptfenster, mit diesen Pfaden für den Word-Export in den Einstellungen (Nothing: wie geschrieben).
-    ''' </summary>
-    Private Function HauptfensterMit(ByVal WordExportPath As String, ByVal WordTemplatePath As String) As KPAMain.KPAMainForm
+    ''' <summary>Startet wie Hauptfenster, mit diesem Vorlagenordner für den Word-Export in den Einstellungen.</summary>
+    Private Function HauptfensterMit(ByVal WordTemplatePath As String) As KPAMain.KPAMainForm
         SchreibeEinstellungen(mDatenbank)
         Dim Ini As New XMLInIReader.XMLIniReader(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "KPAOfflineIni.xml"))
-        Ini.SetCustomIniAttribute("Pfade", "WordExportPath", "value", WordExportPath)
-        If WordTemplatePath IsNot Nothing Then Ini.SetCustomIniAttribute("Pfade", "WordTemplatePath", "value", WordTemplatePath)
+        Ini.SetCustomIniAttribute("Pfade", "WordTemplatePath", "value", WordTemplatePath)
         Ini.Save()
         Dim WelvoRia As Type = Type.GetType("WelvoRia.WelvoRia, WelvoRia", True)
         Assert.True(CBool(WelvoRia.GetMethod("StartFensavo").Invoke(Nothing, Nothing)))
