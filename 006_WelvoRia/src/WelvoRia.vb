@@ -59,6 +59,8 @@ Module WelvoRia
             MINEMEXSplashForm.VersionLabel.Text = "v." & MINEMEXMainForm.KPAGlobals.FensavoVersion
             ' The UI thread is busy until start-up ends, so the label is repainted explicitly.
             MINEMEXSplashForm.VersionLabel.Refresh()
+            ' Mono paints only from the message loop, not on Refresh.
+            Application.DoEvents()
 
             MINEMEXMainForm.KPAGlobals.AdjustRoundingError = 0.000001
 
@@ -154,6 +156,9 @@ Module WelvoRia
 
     Private Function FensavoIsRunning() As Boolean
         Dim processes() As Process = Process.GetProcessesByName(System.IO.Path.GetFileNameWithoutExtension(Application.ExecutablePath))
+        ' Under Mono the other copies are named after the runtime (mono-sgen); their command line names the program.
+        processes = processes.Concat(Process.GetProcessesByName("mono-sgen").Where(Function(p) System.IO.File.Exists("/proc/" & p.Id & "/cmdline") AndAlso _
+            System.IO.File.ReadAllText("/proc/" & p.Id & "/cmdline").Split(ControlChars.NullChar).Any(Function(a) System.IO.Path.GetFileName(a) = System.IO.Path.GetFileName(Application.ExecutablePath)))).ToArray()
 
         ' The list includes this process, so more than one match by executable name means another
         ' copy is running.

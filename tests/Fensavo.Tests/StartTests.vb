@@ -17,4 +17,22 @@ Public Class StartTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub EinZweiterStartEndetSofortWaehrendDasProgrammLaeuft()
+        Dim Ordner As String = NeuerProgrammordner()
+        SchreibeEinstellungen(mDatenbank)
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "KPAOfflineIni.xml"), Path.Combine(Ordner, "KPAOfflineIni.xml"))
+        Using Erster As Process = Process.Start(New ProcessStartInfo("mono", "WelvoRia.exe") With {.WorkingDirectory = Ordner, .UseShellExecute = False})
+            Try
+                ' Der erste Start ist an seiner Prüfung vorbei, bevor der zweite beginnt; ohne sie endet der zweite nicht.
+                Threading.Thread.Sleep(5000)
+                Assert.Equal(0, Starte(Ordner, "WelvoRia.exe", ""))
+                Assert.False(Erster.HasExited)
+            Finally
+                Erster.Kill()
+            End Try
+        End Using
+        Directory.Delete(Ordner, True)
+    End Sub
+
 End Class
