@@ -327,7 +327,6 @@ namespace FarPoint.Win.Spread
             sheet.ActiveColumnIndex = column;
             sheet.ActiveRowIndex = row;
             var selection = sheet.Selection;
-            var rows = new HashSet<int>(selection.SelectedRows(sheet.RowCount));
             bool control = (modifiers & Keys.Control) != 0, shift = (modifiers & Keys.Shift) != 0;
             switch (sheet.OperationMode)
             {
@@ -335,22 +334,18 @@ namespace FarPoint.Win.Spread
                     selection.SetSelection(row, -1, 1, -1);
                     break;
                 case OperationMode.MultiSelect:
-                    if (!rows.Remove(row)) rows.Add(row);
-                    selection.SetRows(rows);
+                    selection.ToggleRow(row);
                     break;
                 case OperationMode.ExtendedSelect:
+                    // Each Ctrl+click is a range of its own; a Shift+click block is one range.
                     if (shift && anchorRow >= 0)
                     {
-                        if (!control) rows.Clear();
-                        for (int i = Math.Min(anchorRow, row); i <= Math.Max(anchorRow, row); i++) rows.Add(i);
-                        selection.SetRows(rows);
+                        int first = Math.Min(anchorRow, row), count = Math.Abs(anchorRow - row) + 1;
+                        if (control) selection.AddRows(first, count);
+                        else selection.SetSelection(first, -1, count, -1);
                         return;
                     }
-                    if (control)
-                    {
-                        if (!rows.Remove(row)) rows.Add(row);
-                        selection.SetRows(rows);
-                    }
+                    if (control) selection.ToggleRow(row);
                     else selection.SetSelection(row, -1, 1, -1);
                     break;
                 default:

@@ -74,19 +74,62 @@ namespace FarPoint.Win.Spread.Model
             Changed?.Invoke(this, EventArgs.Empty);
         }
 
-        /// <summary>Replaces the selection with whole-row ranges, one per block of consecutive rows.</summary>
-        internal void SetRows(IEnumerable<int> rows)
+        /// <summary>A Ctrl+click: a selected row leaves the selection, another is added as a range of its own.</summary>
+        internal void ToggleRow(int row)
         {
-            ranges.Clear();
-            int start = -1, last = -1;
-            foreach (int row in new SortedSet<int>(rows))
+            if (CutRows(row, 1)) Changed?.Invoke(this, EventArgs.Empty);
+            else AddSelection(row, -1, 1, -1);
+        }
+
+        /// <summary>A Ctrl+Shift+click: the rows are added as one range, taken out of the other ranges first.</summary>
+        internal void AddRows(int first, int count)
+        {
+            CutRows(first, count);
+            AddSelection(first, -1, count, -1);
+        }
+
+        /// <summary>Takes the rows first..first+count-1 out of every range; a range around them is split in two.</summary>
+        bool CutRows(int first, int count)
+        {
+            bool changed = false;
+            for (int i = ranges.Count - 1; i >= 0; i--)
             {
-                if (start >= 0 && row != last + 1) { ranges.Add(new CellRange(start, -1, last - start + 1, -1)); start = -1; }
-                if (start < 0) start = row;
-                last = row;
+                CellRange range = ranges[i];
+                int end = range.Row + range.RowCount;
+                if (range.RowCount == -1 || end <= first || range.Row >= first + count) continue;
+                ranges.RemoveAt(i);
+                if (first + count < end) ranges.Insert(i, new CellRange(first + count, range.Column, end - first - count, range.ColumnCount));
+                if (range.Row < first) ranges.Insert(i, new CellRange(range.Row, range.Column, first - range.Row, range.ColumnCount));
+                changed = true;
             }
-            if (start >= 0) ranges.Add(new CellRange(start, -1, last - start + 1, -1));
-            Changed?.Invoke(this, EventArgs.Empty);
+            return changed;
+        }
+
+        /// <summary>
+        /// Follows the rows after the sheet's data changed: newRow gives each row's new row, -1 for a row the data no
+        /// longer has. A range keeps its remaining rows (they stay together), a range without any is dropped.
+        /// </summary>
+        internal void MoveRows(Func<int, int> newRow)
+        {
+            bool changed = false;
+            for (int i = ranges.Count - 1; i >= 0; i--)
+            {
+                CellRange range = ranges[i];
+                if (range.RowCount == -1) continue;
+                int first = -1, count = 0;
+                for (int row = range.Row; row < range.Row + range.RowCount; row++)
+                {
+                    int moved = newRow(row);
+                    if (moved < 0) continue;
+                    if (first < 0) first = moved;
+                    count++;
+                }
+                if (first == range.Row && count == range.RowCount) continue;
+                if (count == 0) ranges.RemoveAt(i);
+                else ranges[i] = new CellRange(first, range.Column, count, range.ColumnCount);
+                changed = true;
+            }
+            if (changed) Changed?.Invoke(this, EventArgs.Empty);
         }
 
         internal bool Contains(int row, int column)
@@ -94,12 +137,6 @@ namespace FarPoint.Win.Spread.Model
             foreach (CellRange range in ranges)
                 if (range.Contains(row, column)) return true;
             return false;
-        }
-
-        internal IEnumerable<int> SelectedRows(int rowCount)
-        {
-            for (int row = 0; row < rowCount; row++)
-                if (Contains(row, -1)) yield return row;
         }
 
         internal CellRange[] ToArray() => ranges.ToArray();

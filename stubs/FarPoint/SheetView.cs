@@ -1,6 +1,7 @@
 // Stand-in for FarPoint Spread (FarPoint.Win.Spread.SheetView): the sheet model behind an FpSpread.
 // Bound rows come live from the form's CurrencyManager; sorting and hiding only change the sheet's own
-// view order, so model row i stays item i of the bound list.
+// view order, so model row i stays item i of the bound list. When the data changes, rows keep their view order
+// (new rows at the end) until the next sort, and the selection follows its rows.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -21,6 +22,7 @@ namespace FarPoint.Win.Spread
         internal readonly Column RowHeaderColumn;
         readonly List<int> view = new List<int>();      // view row -> model row
         readonly List<bool> hidden = new List<bool>();  // per model row, from Rows(i).Visible
+        readonly List<object> records = new List<object>(); // per model row, the record it showed at the last change
         object dataSource;
         string dataMember;
         BindingContext ownContext;
@@ -184,31 +186,14 @@ namespace FarPoint.Win.Spread
         void OnListChanged(object sender, ListChangedEventArgs e)
         {
             int count = list.Count;
-            switch (e.ListChangedType)
+            if (e.ListChangedType == ListChangedType.ItemAdded && view.Count + 1 == count && e.NewIndex == count - 1)
             {
-                case ListChangedType.ItemAdded when view.Count + 1 == count && e.NewIndex >= 0:
-                    // A new row goes to the end of the view until the next sort.
-                    for (int i = 0; i < view.Count; i++) if (view[i] >= e.NewIndex) view[i]++;
-                    view.Add(e.NewIndex);
-                    hidden.Insert(e.NewIndex, false);
-                    break;
-                case ListChangedType.ItemDeleted when view.Count - 1 == count && e.NewIndex >= 0 && e.NewIndex <= count:
-                    view.Remove(e.NewIndex);
-                    for (int i = 0; i < view.Count; i++) if (view[i] > e.NewIndex) view[i]--;
-                    hidden.RemoveAt(e.NewIndex);
-                    break;
-                case ListChangedType.ItemAdded:
-                case ListChangedType.ItemDeleted:
-                case ListChangedType.ItemChanged:
-                case ListChangedType.PropertyDescriptorAdded:
-                case ListChangedType.PropertyDescriptorChanged:
-                case ListChangedType.PropertyDescriptorDeleted:
-                    EnsureRows();
-                    break;
-                default:
-                    ResetRows(true);
-                    break;
+                // The usual new row, last in the list: it goes to the end of the view.
+                view.Add(e.NewIndex);
+                hidden.Add(false);
+                records.Add(RecordOf(e.NewIndex));
             }
+            else if (e.ListChangedType != ListChangedType.ItemChanged || view.Count != count) KeepRows();
             activeRow = manager.Count > 0 ? ViewRowOf(manager.Position) : -1;
             Owner?.OnRowsChanged(this);
         }
@@ -240,13 +225,60 @@ namespace FarPoint.Win.Spread
         {
             view.Clear();
             hidden.Clear();
-            for (int i = 0; i < ModelCount; i++) { view.Add(i); hidden.Add(false); }
+            records.Clear();
+            for (int i = 0; i < ModelCount; i++) { view.Add(i); hidden.Add(false); records.Add(RecordOf(i)); }
             if (keepSort && SortColumn >= 0 && SortColumn < ColumnList.Count) SortView(SortColumn, SortAscending);
+        }
+
+        /// <summary>The record a bound row shows: the data row behind a DataRowView (a view may renew those), else the item.</summary>
+        object RecordOf(int model) => list == null ? null : list[model] is DataRowView item ? item.Row : list[model];
+
+        /// <summary>
+        /// Follows a change of the bound list, as FarPoint keeps its view until it is sorted again: rows whose record
+        /// stays keep their order and hidden state, new records are added at the end, rows of records that are gone
+        /// leave the view and the selection. A list that keeps none of the shown records is shown anew in the sort.
+        /// </summary>
+        void KeepRows()
+        {
+            int count = ModelCount;
+            var modelOf = new Dictionary<object, int>();
+            for (int model = 0; model < count; model++)
+            {
+                object record = RecordOf(model);
+                if (record != null && !modelOf.ContainsKey(record)) modelOf.Add(record, model);
+            }
+            var newView = new List<int>(count);
+            var newViewRow = new int[view.Count];
+            var newHidden = new bool[count];
+            for (int viewRow = 0; viewRow < view.Count; viewRow++)
+            {
+                int old = view[viewRow];
+                newViewRow[viewRow] = -1;
+                if (old >= records.Count || records[old] == null || !modelOf.TryGetValue(records[old], out int model)) continue;
+                modelOf.Remove(records[old]);
+                newViewRow[viewRow] = newView.Count;
+                newView.Add(model);
+                newHidden[model] = hidden[old];
+            }
+            if (newView.Count == 0 && count > 0)
+            {
+                ResetRows(true);
+                return;
+            }
+            var kept = new HashSet<int>(newView);
+            for (int model = 0; model < count; model++) if (!kept.Contains(model)) newView.Add(model);
+            view.Clear();
+            view.AddRange(newView);
+            hidden.Clear();
+            hidden.AddRange(newHidden);
+            records.Clear();
+            for (int model = 0; model < count; model++) records.Add(RecordOf(model));
+            selection.MoveRows(row => row < newViewRow.Length ? newViewRow[row] : row);
         }
 
         void EnsureRows()
         {
-            if (view.Count != ModelCount) ResetRows(true);
+            if (view.Count != ModelCount) KeepRows();
         }
 
         int ViewRowOf(int modelRow)

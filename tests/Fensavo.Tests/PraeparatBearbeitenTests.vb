@@ -321,6 +321,28 @@ Public Class PraeparatBearbeitenTests
     End Sub
 
     <Fact>
+    Public Sub MitStrgKlickGewaehlteMasterdossiersWerdenAlleZugeordnet()
+        Ausfuehren(mDatenbank, "INSERT INTO OFFLINE_MDO (MDO_ID, MDO_NUMMER, MDO_BENENN, FBD_ID, MDS_ID, MDT_ID) VALUES ('M3', 'MD-3', 'Globuli', 'F1', 0, 1)")
+        Using Fenster As KPAMain.KPAMainForm = Hauptfenster(mDatenbank)
+            Dim Edit As SoldeNor.KPAPraeparateEditForm = Neu(Fenster, False)
+            Kopf(Edit)
+            Tippe(Edit, "SachbezeichnungTextBox", "Globuli comp.")
+            Using d As New Dialoge()
+                d.Knopf("Yes")
+                Druecke(Edit, "MasterdossierHinzufuegenButton")
+                Assert.True(d.AlleBeantwortet)
+            End Using
+            ' Zwei benachbarte Zeilen, jede mit Strg angeklickt.
+            Dim Auswahl As FarPoint.Win.Spread.FpSpread = Element(Of FarPoint.Win.Spread.FpSpread)(Fenster.KPAMasterdossierHinzufuegenForm, "MasterdossierSpread")
+            StrgKlicke(Auswahl, 0)
+            StrgKlicke(Auswahl, 1)
+            Druecke(Fenster.KPAMasterdossierHinzufuegenForm, "UebernehmenButton")
+            Druecke(Edit, "SpeichernButton")
+        End Using
+        Assert.Equal("M1, M3", Abfrage(mDatenbank, "SELECT group_concat(MDO_ID, ', ') FROM (SELECT MDO_ID FROM OFFLINE_PRAEP_MDS ORDER BY MDO_ID)"))
+    End Sub
+
+    <Fact>
     Public Sub PraezisierungenDerApplikationsartWerdenPerKlickZugeordnetUndEntfernt()
         Using Fenster As KPAMain.KPAMainForm = Hauptfenster(mDatenbank)
             Dim Edit As SoldeNor.KPAPraeparateEditForm = Neu(Fenster, False)
@@ -424,6 +446,12 @@ Public Class PraeparatBearbeitenTests
         For Each Ereignis In {"OnMouseDown", "OnMouseUp"}
             GetType(Control).GetMethod(Ereignis, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Tabelle, {Maus})
         Next
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>Klickt mit gedrückter Strg-Taste auf eine Zeile der Liste, über die Klickbehandlung ihres Ersatzes.</summary>
+    Private Sub StrgKlicke(ByVal Liste As FarPoint.Win.Spread.FpSpread, ByVal Zeile As Integer)
+        GetType(FarPoint.Win.Spread.FpSpread).GetMethod("OnCellPressed", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Liste, {Zeile, 1, Keys.Control})
         Application.DoEvents()
     End Sub
 

@@ -178,6 +178,28 @@ Public Class PraeparatlisteTests
     End Sub
 
     <Fact>
+    Public Sub FreigebenInSortierterListeGibtGenauDieGewaehltenFrei()
+        Praeparat("P3", "Arnica D30", "S1", 0)
+        Ausfuehren(mDatenbank, "INSERT INTO OFFLINE_PRAEP_GFS (PRP_GAF_ID, PRP_ID, GAF_ID) VALUES (?, ?, ?)", "G3", "P3", 101)
+        Ausfuehren(mDatenbank, "INSERT INTO OFFLINE_ZUS (ZUS_ID, PRP_ID, STF_ID, POT_ID, ZUS_POT_HOEHE, ZUS_MENGE, ZUE_ID, QUA_ID, HVF_ID) VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?)",
+                   "Z3", "P3", "S1", 2, 30, 5, 11, 1, 1)
+        Ausfuehren(mDatenbank, "INSERT INTO OFFLINE_PRAEP_MDS (PRP_ID, MDO_ID) VALUES (?, ?)", "P3", "MD1")
+        Using Fenster As KPAMain.KPAMainForm = Hauptfenster(mDatenbank)
+            Dim Liste As SoldeNor.SoldeNorForm = Praeparateliste(Fenster)
+            ' Nach Status absteigend: eine freigegebene Zeile rückt ans Ende, die übrigen bleiben, bis neu sortiert wird.
+            Kopf(Liste, "Status")
+            Kopf(Liste, "Status")
+            Waehle(Liste, "Arnica D12", "Arnica D30")
+            Using d As New Dialoge()
+                d.Knopf("Yes").Knopf("Schliessen")
+                Druecke(Liste, "FreigebenButton")
+                Assert.True(d.AlleBeantwortet)
+            End Using
+        End Using
+        Assert.Equal("P1 2, P2 0, P3 2", Abfrage(mDatenbank, "SELECT group_concat(PRP_ID || ' ' || PST_ID, ', ') FROM (SELECT PRP_ID, PST_ID FROM OFFLINE_PRP ORDER BY PRP_ID)"))
+    End Sub
+
+    <Fact>
     Public Sub FehlgeschlageneFreigabeWirdGanzZurueckgenommenUndBerichtet()
         Ausfuehren(mDatenbank, "CREATE TRIGGER MasterdossierGesperrt BEFORE UPDATE ON OFFLINE_MDO BEGIN SELECT RAISE(ABORT, 'gesperrt'); END")
         Using Fenster As KPAMain.KPAMainForm = Hauptfenster(mDatenbank)
@@ -212,6 +234,18 @@ Public Class PraeparatlisteTests
         Assert.Equal("Arnica D12|0|0|", Abfrage(mDatenbank, "SELECT PRP_SACHBEZ || '|' || PST_ID || '|' || PRP_VALIDIERT || '|' || IFNULL(PRP_FIRST_EXPORTED, '') FROM OFFLINE_PRP WHERE PRP_ID = ?", Kopie))
         Assert.Equal("S1 12.0 5.0|101|MD1", Abfrage(mDatenbank, "SELECT (SELECT STF_ID || ' ' || ZUS_POT_HOEHE || ' ' || ZUS_MENGE FROM OFFLINE_ZUS WHERE PRP_ID = ? AND ZUS_ID <> 'Z1') || '|' || " &
                                                          "(SELECT GAF_ID FROM OFFLINE_PRAEP_GFS WHERE PRP_ID = ? AND PRP_GAF_ID <> 'G1') || '|' || (SELECT MDO_ID FROM OFFLINE_PRAEP_MDS WHERE PRP_ID = ?)", Kopie, Kopie, Kopie))
+    End Sub
+
+    <Fact>
+    Public Sub KopierenInSortierterListeKopiertJedesGewaehltePraeparatEinmal()
+        Using Fenster As KPAMain.KPAMainForm = Hauptfenster(mDatenbank)
+            Dim Liste As SoldeNor.SoldeNorForm = Praeparateliste(Fenster)
+            Kopf(Liste, "Sachbezeichnung")
+            Kopf(Liste, "Sachbezeichnung")
+            Waehle(Liste, "Belladonna", "Arnica D12")
+            Druecke(Liste, "KopierenButton")
+        End Using
+        Assert.Equal("Arnica D12, Arnica D12, Belladonna, Belladonna", Abfrage(mDatenbank, "SELECT group_concat(PRP_SACHBEZ, ', ') FROM (SELECT PRP_SACHBEZ FROM OFFLINE_PRP ORDER BY PRP_SACHBEZ)"))
     End Sub
 
     <Fact>
