@@ -8,6 +8,10 @@ Public Class DraveRiaForm
   Private mMINEMEXGlobals As KPAGlobals.KPAGlobals
   Private mBindingManager As BindingManagerBase
   ''' <summary>
+  ''' The binding position at the last position change.
+  ''' </summary>
+  Private mLetztePosition As Integer = -1
+  ''' <summary>
   ''' Between the two sort events, FPSelectionModel holds view rows and FPSelectionModel2 holds
   ''' model rows.
   ''' </summary>
@@ -69,6 +73,7 @@ Public Class DraveRiaForm
   Private Sub DraveRiaForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
     'Binding Manager 
     AddHandler Me.BindingManager.PositionChanged, AddressOf BindingManager_PositionChanged
+    mLetztePosition = Me.BindingManager.Position
 
     AddHandler Me.MasterdossierSpread.CellDoubleClick, AddressOf Me.MasterdossierSpread_CellDoubleClick
     AddHandler Me.MasterdossierSpread.AutoSortedColumn, AddressOf Me.MasterdossierSpread_AutoSortedColumn
@@ -93,6 +98,10 @@ Public Class DraveRiaForm
   ''' selected.
   ''' </summary>
   Private Sub BindingManager_PositionChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    ' Mono's CurrencyManager reports a position change after every reset of the list (AcceptChanges) even when the
+    ' position stays; as under .NET, only a new position counts, so a deleted row's place is not selected anew.
+    If Me.BindingManager.Position = mLetztePosition Then Exit Sub
+    mLetztePosition = Me.BindingManager.Position
     If Me.MasterdossierSpread_Sheet1.Models.Selection.Count = 0 Then
       Me.MasterdossierSpread_Sheet1.Models.Selection.AddSelection(Me.MasterdossierSpread_Sheet1.GetViewRowFromModelRow(Me.BindingManager.Position), -1, 1, -1)
     End If

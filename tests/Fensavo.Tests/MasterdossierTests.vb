@@ -168,6 +168,28 @@ Public Class MasterdossierTests
     End Sub
 
     <Fact>
+    Public Sub GeloeschteZeileVerlaesstDieAuswahlOhneDieNachrueckendeZuWaehlen()
+        Vorhanden()
+        Using Fenster As KPAMain.KPAMainForm = Hauptfenster(mDatenbank)
+            Menue(Fenster, "Masterdossiers")
+            Dim Liste As Form = Fenster.KPAMasterdossierMainForm
+            Dim Spread As FarPoint.Win.Spread.FpSpread = Element(Of FarPoint.Win.Spread.FpSpread)(Liste, "MasterdossierSpread")
+            KlickeKopf(Spread, "Benennung")
+            Klicke(Spread, ZeileMit(Spread, "Benennung", "Arnica"))
+            Using d As New Dialoge()
+                d.Knopf("Yes").Knopf("OK")
+                Druecke(Liste, "LoeschenButton")
+                Assert.True(d.AlleBeantwortet)
+            End Using
+            ' Belladonna rückt an die Stelle von Arnica, bleibt aber ungewählt; ein zweites Löschen ist nicht frei.
+            Assert.Equal({"Belladonna", "Calendula"}, Zeilen(Spread, "Benennung"))
+            Assert.Empty(Ausgewaehlt(Spread, "Benennung"))
+            Assert.Equal("False|False|False", Knoepfe(Liste))
+        End Using
+        Assert.Equal("M2, M3", Abfrage(mDatenbank, "SELECT group_concat(MDO_ID, ', ') FROM (SELECT MDO_ID FROM OFFLINE_MDO ORDER BY MDO_ID)"))
+    End Sub
+
+    <Fact>
     Public Sub FreigebenSetztNeueMasterdossiersAufFreigegeben()
         Vorhanden()
         Using Fenster As KPAMain.KPAMainForm = Hauptfenster(mDatenbank)
