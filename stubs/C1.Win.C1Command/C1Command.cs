@@ -166,6 +166,19 @@ namespace C1.Win.C1Command
         public C1CommandLinks CommandLinks { get; private set; }
 
         public C1CommandHolder CommandHolder { get; set; }
+
+        /// <summary>Enabled and ForeColor show at once (Mono's MenuStrip does not repaint its items for them).</summary>
+        protected override void OnEnabledChanged(EventArgs e)
+        {
+            base.OnEnabledChanged(e);
+            Invalidate();
+        }
+
+        protected override void OnForeColorChanged(EventArgs e)
+        {
+            base.OnForeColorChanged(e);
+            Invalidate();
+        }
     }
 
     /// <summary>Strings of the command UI, kept as the designer sets them.</summary>
