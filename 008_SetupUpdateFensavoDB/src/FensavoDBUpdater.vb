@@ -700,7 +700,7 @@ Public Class FensavoDBUpdater
       Dim Info As New FileInfo(mOldDBPath)
       Dim BackupDBPath As New System.Text.StringBuilder
       BackupDBPath.Append(Info.DirectoryName)
-      BackupDBPath.Append("\")
+      BackupDBPath.Append(Path.DirectorySeparatorChar)
       ' Only the text before the first dot is kept. For example, "fensavo.v2.mdb" gives "fensavo",
       ' and the backup is written as "fensavo_<ddMMMyyyyhhmmss>_bak.mdb" in the same folder.
       BackupDBPath.Append(Split(Info.Name, ".")(0))
