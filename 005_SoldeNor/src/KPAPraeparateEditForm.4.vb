@@ -134,7 +134,12 @@ Partial Public Class KPAPraeparateEditForm
                     StoffForm.GesamtKonzentration = Gesamt
                 Next
             End If
+            ' The row joins the composition list here. Mono's DataGrid fails for the rest of the
+            ' session when its empty list gets a first row (it moves onto the row before it has made
+            ' room for it), so the grid lets go of the list meanwhile.
+            ZusammensetzungGrid.SetDataBinding(Nothing, ZusammensetzungGrid.DataMember)
             NeueZeile.EndEdit()
+            ZusammensetzungGrid.SetDataBinding(mZalteNia.MainDataSet, ZusammensetzungGrid.DataMember)
             ' Moves the composition list to its last entry, where the new row is expected to
             ' appear.
             ZusManager.Position = ZusManager.Count - 1
@@ -182,6 +187,9 @@ Partial Public Class KPAPraeparateEditForm
                 End If
                 NeueZeile.EndEdit()
             Else
+                ' Mono's DataGrid keeps its current row when the current last row goes (the list
+                ' moves back without notice), so the list moves to the row before first.
+                ZusManager.Position = ZusManager.Count - 2
                 NeueZeile.Delete()
             End If
 

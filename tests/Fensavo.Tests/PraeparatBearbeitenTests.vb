@@ -275,6 +275,36 @@ Public Class PraeparatBearbeitenTests
             Assert.Equal({"Arnica montana|D|6|10|%"}, Zeilen(Edit, "ZusammensetzungGrid", "STB_NAME", "POT_CODE", "ZUS_POT_HOEHE", "ZUS_MENGE", "ZUE_NAME"))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub ErstePotenzZeigtSichImGridUndDieGewaehltePotenzWirdBearbeitet()
+        ' Ohne Präparat in der Datenbank: das erste entsteht mit dem Speichern vor der ersten Potenz.
+        Dim Hoehe As String = Nothing
+        Using Fenster As KPAMain.KPAMainForm = Hauptfenster(mDatenbank)
+            Dim Edit As SoldeNor.KPAPraeparateEditForm = Neu(Fenster, True)
+            Dim Zusammensetzung As DataGrid = Element(Of DataGrid)(Edit, "ZusammensetzungGrid")
+            Kopf(Edit)
+            Using d As New Dialoge()
+                d.Mit(Function(f) Suche(f, "arn") AndAlso Spaeter(f, "Übernehmen"))
+                Druecke(Edit, "StoffAuswahlButton")
+                d.Knopf("Yes").Mit(Potenz("6"))
+                Druecke(Edit, "StoffHinzufügenButton")
+                Klicke(Zusammensetzung, 0)
+                d.Mit(Potenz("12"))
+                Druecke(Edit, "StoffHinzufügenButton")
+                Klicke(Zusammensetzung, 0)
+                d.Mit(Function(f)
+                          Hoehe = Teil(f, "PotenzhoeheTextBox").Text
+                          Teil(f, "PotenzhoeheTextBox").Text = "8"
+                          Return Dialoge.Druecke(f, "Übernehmen")
+                      End Function)
+                Druecke(Edit, "StoffBearbeitenButton")
+                Assert.True(d.AlleBeantwortet)
+            End Using
+            Assert.Equal("6", Hoehe)
+            Assert.Equal({"D|8", "D|12"}, Zeilen(Edit, "ZusammensetzungGrid", "POT_CODE", "ZUS_POT_HOEHE"))
+        End Using
+    End Sub
 #End Region
 
 #Region "Masterdossiers und Präzisierungen"
@@ -386,6 +416,17 @@ Public Class PraeparatBearbeitenTests
         Waehle(Edit, "GalenischeFormComboBox", "Einnahme innerlich")
         Waehle(Edit, "FirmenbasisDossierComboBox", "123456")
     End Sub
+
+    ''' <summary>Füllt den Potenzdialog mit D und dieser Höhe, HAB und Verfahren 1 und übernimmt.</summary>
+    Private Function Potenz(ByVal Hoehe As String) As Func(Of Form, Boolean)
+        Return Function(f)
+                   Waehle(f, "PotenzierungsartComboBox", "D")
+                   Teil(f, "PotenzhoeheTextBox").Text = Hoehe
+                   Waehle(f, "QuellenangabeComboBox", "HAB")
+                   Waehle(f, "HerstellungsverfahrenComboBox", "Verfahren 1")
+                   Return Dialoge.Druecke(f, "Übernehmen")
+               End Function
+    End Function
 
     ''' <summary>Merkt sich den Text der Meldung und schliesst sie mit OK.</summary>
     Private Function Gelesen(ByVal Texte As List(Of String)) As Func(Of Form, Boolean)
