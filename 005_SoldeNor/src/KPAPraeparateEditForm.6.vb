@@ -196,10 +196,14 @@ Partial Public Class KPAPraeparateEditForm
     ''' <summary>
     ''' Bindet ein Grid neu an seine Datenquelle, nachdem seine Spalten neu aufgebaut wurden. Mono
     ''' verbindet Spaltenstile nur beim Binden der Liste mit den Daten, sonst bleibt das Grid leer.
+    ''' Es behält auch den Tabellenstil, den es zuerst zeigte: erst neu hinzugefügt gilt der aktuelle.
     ''' </summary>
     Private Sub GridNeuBinden(ByVal DataGrid As DataGrid)
         Dim Quelle As Object = DataGrid.DataSource
         Dim Member As String = DataGrid.DataMember
+        Dim Stil As DataGridTableStyle = DataGrid.TableStyles(0)
+        DataGrid.TableStyles.Clear()
+        DataGrid.TableStyles.Add(Stil)
         DataGrid.DataSource = Nothing
         DataGrid.SetDataBinding(Quelle, Member)
     End Sub
