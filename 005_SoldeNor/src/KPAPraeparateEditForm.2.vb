@@ -59,12 +59,13 @@ Partial Public Class KPAPraeparateEditForm
     End Sub
 
     Private Sub AbbrechenButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AbbrechenButton.Click
-        ' Cancel discards the form's changes without asking, clears PRP_ID and then leaves the
-        ' form.
+        ' Cancel leaves the edit mode first, so the therapy direction and company base dossier
+        ' handlers do not take the list's move off a rejected new preparation for a change of the
+        ' row it lands on; then it discards the form's changes without asking and clears PRP_ID.
+        KPAGlobals.MainMode = MainModeEnumeration.Praeparateverwaltung
         PraeparatRejectChanges()
         PRP_ID = Nothing
         KPAGlobals.FormatPraeparatMainFormDelegateInvoked.Invoke(False, False)
-        KPAGlobals.MainMode = MainModeEnumeration.Praeparateverwaltung
     End Sub
 
     Private Sub StoffHinzufügenButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles StoffHinzufügenButton.Click

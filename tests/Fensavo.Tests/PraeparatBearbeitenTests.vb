@@ -127,6 +127,20 @@ Public Class PraeparatBearbeitenTests
     End Sub
 
     <Fact>
+    Public Sub AbbrechenEinesNeuenPraeparatsLaesstDasGespeicherteUnveraendert()
+        Ausfuehren(mDatenbank, "INSERT INTO OFFLINE_PRP (PRP_ID, STF_ID, PRP_SACHBEZ, FBD_ID, PRT_ID, THR_ID, GAF_ID, PST_ID) VALUES ('P1', 'S1', 'Arnica D6', 'F1', 1, 1, 1, 0)")
+        Using Fenster As KPAMain.KPAMainForm = Hauptfenster(mDatenbank)
+            Druecke(Neu(Fenster, False), "AbbrechenButton")
+            ' Das nächste Speichern schreibt alle geänderten Präparate; das gespeicherte ist unverändert.
+            Dim Edit As SoldeNor.KPAPraeparateEditForm = Neu(Fenster, False)
+            Kopf(Edit)
+            Tippe(Edit, "SachbezeichnungTextBox", "Globuli comp.")
+            Druecke(Edit, "SchliessenButton")
+        End Using
+        Assert.Equal("Arnica D6|S1", Abfrage(mDatenbank, "SELECT PRP_SACHBEZ || '|' || STF_ID FROM OFFLINE_PRP WHERE PRP_ID = 'P1'"))
+    End Sub
+
+    <Fact>
     Public Sub FreigegebenesPraeparatWirdNurAngesehenUndGeschlossen()
         Ausfuehren(mDatenbank, "INSERT INTO OFFLINE_PRP (PRP_ID, STF_ID, PRP_SACHBEZ, FBD_ID, PRT_ID, THR_ID, GAF_ID, PST_ID) VALUES ('P1', 'S1', 'Arnica D6', 'F1', 1, 1, 1, 2)")
         Ausfuehren(mDatenbank, "INSERT INTO OFFLINE_ZUS (ZUS_ID, PRP_ID, STF_ID, POT_ID, ZUS_POT_HOEHE, QUA_ID, HVF_ID) VALUES ('Z1', 'P1', 'S1', 2, 6, 2, 1)")
