@@ -177,6 +177,9 @@ Public Class KPAStoffListeForm
         If Me.Visible Then
             ' Reset on every show so that a hidden dialog never reports an earlier selection.
             StoffUebernehmen = False
+            ' Mono's ShowDialog keeps the result of the last use, so Closing would take the close box
+            ' for an earlier OK; closing the dialog is a cancel.
+            Me.DialogResult = Windows.Forms.DialogResult.None
             ' The filter box is emptied on every show so the list starts unfiltered. The cursor
             ' change only happens when there was text to clear.
             If FilterTextBox.Text <> Nothing Then

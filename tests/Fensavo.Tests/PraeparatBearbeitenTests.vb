@@ -195,6 +195,27 @@ Public Class PraeparatBearbeitenTests
             Assert.Empty(Zeilen(Edit, "ZusammensetzungGrid", "POT_CODE"))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub SchliessenDerStofflisteUebernimmtKeinenStoff()
+        Using Fenster As KPAMain.KPAMainForm = Hauptfenster(mDatenbank)
+            Dim Edit As SoldeNor.KPAPraeparateEditForm = Neu(Fenster, True)
+            Kopf(Edit)
+            Using d As New Dialoge()
+                d.Mit(Function(f) Suche(f, "arn") AndAlso Spaeter(f, "Übernehmen"))
+                Druecke(Edit, "StoffAuswahlButton")
+                Tippe(Edit, "SachbezeichnungTextBox", "Arnica Globuli")
+                ' Das Schliessfeld bricht ab wie Abbrechen, auch nach einer früheren Wahl.
+                d.Mit(Function(f)
+                          f.Close()
+                          Return True
+                      End Function)
+                Druecke(Edit, "StoffAuswahlButton")
+                Assert.Equal({"Stoffliste", "Stoffliste"}, d.Titel)
+            End Using
+            Assert.Equal("Arnica Globuli", Teil(Edit, "SachbezeichnungTextBox").Text)
+        End Using
+    End Sub
 #End Region
 
 #Region "Zusammensetzung"
