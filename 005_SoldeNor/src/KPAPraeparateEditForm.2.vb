@@ -101,6 +101,10 @@ Partial Public Class KPAPraeparateEditForm
         Dim SelectedRows As ArrayList = mKPAGlobals.GetSelectedRowsDelegateInvoked.Invoke(Me.BindingContext, ZusammensetzungGrid)
         Dim i As Integer
 
+        ' Mono's DataGrid keeps its current row when the current last row goes (the list moves back
+        ' without notice), so the list moves to the first row before the removal.
+        ZusammensetzungBM.Position = 0
+
         ' The loop runs from the last selected index to the first. With ascending indices such as
         ' 2 and 5, row 5 is removed first, so index 2 still points at the same record. Removing 2
         ' first would shift the old row 5 to position 4.

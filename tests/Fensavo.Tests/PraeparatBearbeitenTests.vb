@@ -312,7 +312,7 @@ Public Class PraeparatBearbeitenTests
     End Sub
 
     <Fact>
-    Public Sub ErstePotenzZeigtSichImGridUndDieGewaehltePotenzWirdBearbeitet()
+    Public Sub ErstePotenzZeigtSichImGridUndDieGewaehltePotenzWirdBearbeitetUndEntfernt()
         ' Ohne Präparat in der Datenbank: das erste entsteht mit dem Speichern vor der ersten Potenz.
         Dim Hoehe As String = Nothing
         Using Fenster As KPAMain.KPAMainForm = Hauptfenster(mDatenbank)
@@ -338,6 +338,12 @@ Public Class PraeparatBearbeitenTests
             End Using
             Assert.Equal("6", Hoehe)
             Assert.Equal({"D|8", "D|12"}, Zeilen(Edit, "ZusammensetzungGrid", "POT_CODE", "ZUS_POT_HOEHE"))
+            ' Nach dem Entfernen der letzten Zeile nimmt die Tabelle Klicks weiter an.
+            Klicke(Zusammensetzung, 1)
+            Druecke(Edit, "StoffEntfernenButton")
+            Assert.Equal({"D|8"}, Zeilen(Edit, "ZusammensetzungGrid", "POT_CODE", "ZUS_POT_HOEHE"))
+            Klicke(Zusammensetzung, 0)
+            Assert.Equal(0, Zusammensetzung.CurrentRowIndex)
         End Using
     End Sub
 #End Region
