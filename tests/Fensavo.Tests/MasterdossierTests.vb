@@ -258,7 +258,7 @@ Public MustInherit Class Dossiertests
         Return Spread.Sheets(0).Columns.Cast(Of FarPoint.Win.Spread.Column)().Single(Function(c) c.Visible AndAlso c.Label = Beschriftung).Index
     End Function
 
-    Protected Shared Sub Klicke(ByVal Spread As FarPoint.Win.Spread.FpSpread, ByVal Zeile As Integer, Optional ByVal Tasten As Keys = Keys.None)
+    Friend Shared Sub Klicke(ByVal Spread As FarPoint.Win.Spread.FpSpread, ByVal Zeile As Integer, Optional ByVal Tasten As Keys = Keys.None)
         Rufe(Spread, "OnCellPressed", Zeile, 1, Tasten)
     End Sub
 

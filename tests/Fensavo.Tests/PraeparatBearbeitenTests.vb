@@ -405,8 +405,8 @@ Public Class PraeparatBearbeitenTests
             End Using
             ' Zwei benachbarte Zeilen, jede mit Strg angeklickt.
             Dim Auswahl As FarPoint.Win.Spread.FpSpread = Element(Of FarPoint.Win.Spread.FpSpread)(Fenster.KPAMasterdossierHinzufuegenForm, "MasterdossierSpread")
-            StrgKlicke(Auswahl, 0)
-            StrgKlicke(Auswahl, 1)
+            Dossiertests.Klicke(Auswahl, 0, Keys.Control)
+            Dossiertests.Klicke(Auswahl, 1, Keys.Control)
             Druecke(Fenster.KPAMasterdossierHinzufuegenForm, "UebernehmenButton")
             Druecke(Edit, "SpeichernButton")
         End Using
@@ -528,12 +528,6 @@ Public Class PraeparatBearbeitenTests
         For Each Ereignis In {"OnMouseDown", "OnMouseUp"}
             GetType(Control).GetMethod(Ereignis, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Tabelle, {Maus})
         Next
-        Application.DoEvents()
-    End Sub
-
-    ''' <summary>Klickt mit gedrückter Strg-Taste auf eine Zeile der Liste, über die Klickbehandlung ihres Ersatzes.</summary>
-    Private Sub StrgKlicke(ByVal Liste As FarPoint.Win.Spread.FpSpread, ByVal Zeile As Integer)
-        GetType(FarPoint.Win.Spread.FpSpread).GetMethod("OnCellPressed", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Liste, {Zeile, 1, Keys.Control})
         Application.DoEvents()
     End Sub
 
