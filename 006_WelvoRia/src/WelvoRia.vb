@@ -157,8 +157,9 @@ Module WelvoRia
     Private Function FensavoIsRunning() As Boolean
         Dim processes() As Process = Process.GetProcessesByName(System.IO.Path.GetFileNameWithoutExtension(Application.ExecutablePath))
         ' Under Mono the other copies are named after the runtime (mono-sgen); their command line names the program.
+        Dim Programm As String = System.IO.Path.GetFileName(Application.ExecutablePath)
         processes = processes.Concat(Process.GetProcessesByName("mono-sgen").Where(Function(p) System.IO.File.Exists("/proc/" & p.Id & "/cmdline") AndAlso _
-            System.IO.File.ReadAllText("/proc/" & p.Id & "/cmdline").Split(ControlChars.NullChar).Any(Function(a) System.IO.Path.GetFileName(a) = System.IO.Path.GetFileName(Application.ExecutablePath)))).ToArray()
+            System.IO.File.ReadAllText("/proc/" & p.Id & "/cmdline").Split(ControlChars.NullChar).Any(Function(a) System.IO.Path.GetFileName(a) = Programm))).ToArray()
 
         ' The list includes this process, so more than one match by executable name means another
         ' copy is running.
