@@ -672,7 +672,7 @@ Public Class KPAMainForm
                     'If reading value from ini file didn't work out
                     If Me.ZalteNia.AccessDBPath = Nothing Then
                         'Set access db path to Fensavo.mdb in the application directory
-                        Me.ZalteNia.AccessDBPath = System.IO.Path.GetDirectoryName([Assembly].GetExecutingAssembly.Location) & "\Fensavo.mdb"
+                        Me.ZalteNia.AccessDBPath = System.IO.Path.GetDirectoryName([Assembly].GetExecutingAssembly.Location) & System.IO.Path.DirectorySeparatorChar & "Fensavo.mdb"
                     End If
             End Select
 

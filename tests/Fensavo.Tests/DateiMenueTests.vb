@@ -23,8 +23,12 @@ Public Class DateiMenueTests
             "<STOFF_SYNONYMS><STF_ID>S1</STF_ID><STF_SYNS_INC>@Arnica montana</STF_SYNS_INC></STOFF_SYNONYMS>" &
             "<FENSAVO_PARAMS><PARAM_NAME>has.version</PARAM_NAME><PARAM_VALUE>7</PARAM_VALUE></FENSAVO_PARAMS>" &
             "<TERI_GAFO><TEGA_ID>1</TEGA_ID><TEGA_THR_ID>1</TEGA_THR_ID><TEGA_GAF_ID>1</TEGA_GAF_ID></TERI_GAFO>")
+        ' Wie install.sh: AccessDBPfad leer, die Datenbank als Fensavo.mdb neben dem Programm.
+        Dim Programm As String = AppDomain.CurrentDomain.BaseDirectory
+        Dim Datenbank As String = Path.Combine(Programm, "Fensavo.mdb")
+        File.Copy(mDatenbank, Datenbank, True)
         Dim Meldungen As New List(Of String)
-        Using Fenster As KPAMain.KPAMainForm = Hauptfenster(mDatenbank)
+        Using Fenster As KPAMain.KPAMainForm = Hauptfenster("")
             ' Nein zur Übersicht der Änderungen: nichts wird geschrieben.
             Using d As New Dialoge()
                 d.Mit(Waehle(Datei)).Mit(Antwort("No", Meldungen)).Mit(Antwort("OK", Meldungen))
@@ -33,7 +37,7 @@ Public Class DateiMenueTests
             End Using
             Assert.Contains("Tabelle: STOFF" & vbNewLine & "Neue Daten: 1" & vbNewLine, Meldungen(0))
             Assert.Equal("Import von neuen Stammdaten fehlgeschlagen!", Meldungen(1))
-            Assert.Equal("FALSE", Abfrage(mDatenbank, "SELECT PARAM_VALUE FROM FENSAVO_PARAMS WHERE PARAM_NAME = ?", "CheckPraeparate"))
+            Assert.Equal("FALSE", Abfrage(Datenbank, "SELECT PARAM_VALUE FROM FENSAVO_PARAMS WHERE PARAM_NAME = ?", "CheckPraeparate"))
             Assert.True(Fenster.Visible)
 
             Using d As New Dialoge()
@@ -45,10 +49,12 @@ Public Class DateiMenueTests
             ' Geschlossen ohne die Frage beim Beenden.
             Assert.False(Fenster.Visible)
         End Using
-        Assert.Single(Directory.GetFiles(mOrdner, "Fensavo_*_bak.mdb"))
-        Assert.Equal("Arnica montana", Abfrage(mDatenbank, "SELECT STB_NAME FROM STOFF, STOFF_BEZEICHNUNG WHERE STOFF.STB_ID = STOFF_BEZEICHNUNG.STB_ID AND STF_ID = ?", "S1"))
-        Assert.Equal("7", Abfrage(mDatenbank, "SELECT PARAM_VALUE FROM FENSAVO_PARAMS WHERE PARAM_NAME = ?", "has.version"))
-        Assert.Equal("TRUE", Abfrage(mDatenbank, "SELECT PARAM_VALUE FROM FENSAVO_PARAMS WHERE PARAM_NAME = ?", "CheckPraeparate"))
+        Dim Sicherungen() As String = Directory.GetFiles(Programm, "Fensavo_*_bak.mdb")
+        Array.ForEach(Sicherungen, AddressOf File.Delete)
+        Assert.Single(Sicherungen)
+        Assert.Equal("Arnica montana", Abfrage(Datenbank, "SELECT STB_NAME FROM STOFF, STOFF_BEZEICHNUNG WHERE STOFF.STB_ID = STOFF_BEZEICHNUNG.STB_ID AND STF_ID = ?", "S1"))
+        Assert.Equal("7", Abfrage(Datenbank, "SELECT PARAM_VALUE FROM FENSAVO_PARAMS WHERE PARAM_NAME = ?", "has.version"))
+        Assert.Equal("TRUE", Abfrage(Datenbank, "SELECT PARAM_VALUE FROM FENSAVO_PARAMS WHERE PARAM_NAME = ?", "CheckPraeparate"))
     End Sub
 
     <Fact>
