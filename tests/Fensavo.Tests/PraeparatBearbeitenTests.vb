@@ -322,6 +322,7 @@ Public Class PraeparatBearbeitenTests
             Using d As New Dialoge()
                 d.Mit(Function(f) Suche(f, "arn") AndAlso Spaeter(f, "Übernehmen"))
                 Druecke(Edit, "StoffAuswahlButton")
+                Zusammensetzung.Focus()
                 d.Knopf("Yes").Mit(Potenz("6"))
                 Druecke(Edit, "StoffHinzufügenButton")
                 Klicke(Zusammensetzung, 0)
@@ -344,6 +345,17 @@ Public Class PraeparatBearbeitenTests
             Assert.Equal({"D|8"}, Zeilen(Edit, "ZusammensetzungGrid", "POT_CODE", "ZUS_POT_HOEHE"))
             Klicke(Zusammensetzung, 0)
             Assert.Equal(0, Zusammensetzung.CurrentRowIndex)
+            ' Auch nach dem Entfernen der einzigen Zeile: Klick in die leere Tabelle, neue Potenz, Speichern.
+            Druecke(Edit, "StoffEntfernenButton")
+            Assert.Empty(Zeilen(Edit, "ZusammensetzungGrid", "POT_CODE"))
+            Zusammensetzung.Focus()
+            Using d As New Dialoge()
+                d.Mit(Potenz("4"))
+                Druecke(Edit, "StoffHinzufügenButton")
+                Assert.True(d.AlleBeantwortet)
+            End Using
+            Druecke(Edit, "SpeichernButton")
+            Assert.Equal(4, CInt(Abfrage(mDatenbank, "SELECT ZUS_POT_HOEHE FROM OFFLINE_ZUS")))
         End Using
     End Sub
 #End Region
