@@ -6,6 +6,7 @@ using System.Collections.Generic;
 using System.ComponentModel;
 using System.Drawing;
 using System.Linq;
+using System.Reflection;
 using System.Text.RegularExpressions;
 using System.Windows.Forms;
 using FarPoint.Win.Spread.CellType;
@@ -147,13 +148,15 @@ namespace FarPoint.Win.Spread
         internal void CheckLeftColumn()
         {
             if (horizontalPolicy == ScrollBarPolicy.Never) return;
-            int offset = grid.HorizontalScrollingOffset, x = 0, left = leftColumn;
+            int offset = grid.HorizontalScrollingOffset, total = OffsetOf(grid.ColumnCount), x = 0, left = leftColumn;
             for (int i = 0; i < grid.ColumnCount; i++)
             {
                 if (!grid.Columns[i].Visible) continue;
+                // The column at the offset; with the bar at its end, the first one from which the rest shows whole.
+                if (x + grid.Columns[i].Width > offset && (total - offset > grid.ColumnsWidth || total - x <= grid.ColumnsWidth)) { left = i; break; }
                 x += grid.Columns[i].Width;
-                if (x > offset) { left = i; break; }
             }
+            grid.ShowFrom(left);
             if (left == leftColumn) return;
             leftColumn = left;
             LeftChange?.Invoke(this, new LeftChangeEventArgs(left));
@@ -452,6 +455,9 @@ namespace FarPoint.Win.Spread
         readonly FpSpread spread;
         internal int Syncing;
         bool pressing;
+        // Mono's grid shows whole columns from this field, which it takes from the offset counting hidden columns too,
+        // and only when that column changes; the spread sets it to its own left column instead.
+        static readonly FieldInfo firstColumn = typeof(DataGridView).GetField("first_col_index", BindingFlags.NonPublic | BindingFlags.Instance);
 
         internal SpreadGrid(FpSpread spread)
         {
@@ -465,6 +471,17 @@ namespace FarPoint.Win.Spread
             SelectionMode = DataGridViewSelectionMode.CellSelect;
             RowHeadersWidthSizeMode = DataGridViewRowHeadersWidthSizeMode.DisableResizing;
             ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.DisableResizing;
+            HorizontalScrollBar.ValueChanged += (s, e) => { if (IsHandleCreated) BeginInvoke((Action)spread.CheckLeftColumn); };
+        }
+
+        /// <summary>Width of the part that shows the scrolling columns.</summary>
+        internal int ColumnsWidth => ClientSize.Width - (VerticalScrollBar.Visible ? VerticalScrollBar.Width : 0) - (RowHeadersVisible ? RowHeadersWidth : 0);
+
+        internal void ShowFrom(int column)
+        {
+            if (firstColumn == null || column >= ColumnCount || (int)firstColumn.GetValue(this) == column) return;
+            firstColumn.SetValue(this, column);
+            Invalidate();
         }
 
         SheetView Sheet => spread.ActiveSheet;

@@ -60,6 +60,31 @@ Public Class PraeparatlisteTests
     End Sub
 
     <Fact>
+    Public Sub ListeUndFilterzeileRollenMitDerBildlaufleisteAuchBeiWenigenZeilen()
+        Using Fenster As KPAMain.KPAMainForm = Hauptfenster(mDatenbank)
+            Fenster.Width = 1270
+            Dim Liste As SoldeNor.SoldeNorForm = Praeparateliste(Fenster)
+            Dim Tabelle As DataGridView = Anzeige(Liste, "PraeparateSpread"), Filter As DataGridView = Anzeige(Liste, "FilterSpread")
+            ' Klicks auf den rechten Pfeil der Bildlaufleiste, bis sie am Ende steht.
+            Dim Leiste As HScrollBar = Tabelle.Controls.OfType(Of HScrollBar)().Single()
+            Dim Pfeil As New MouseEventArgs(MouseButtons.Left, 1, Leiste.Width - 4, Leiste.Height \ 2, 0)
+            For Klick As Integer = 1 To 10
+                For Each Ereignis As String In {"OnMouseDown", "OnMouseUp"}
+                    GetType(Control).GetMethod(Ereignis, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Leiste, {Pfeil})
+                Next
+                Application.DoEvents()
+            Next
+            ' Die erste Spalte ist hinausgerollt, die letzte ganz zu sehen; die Filterzeile steht Spalte für Spalte darüber.
+            Dim Spalten As Integer() = (From c In Tabelle.Columns.Cast(Of DataGridViewColumn)() Where c.Visible Select c.Index).ToArray()
+            Assert.Equal(0, Tabelle.GetColumnDisplayRectangle(Spalten.First(), False).Width)
+            Assert.InRange(Tabelle.GetColumnDisplayRectangle(Spalten.Last(), False).Right, 1, Tabelle.ClientSize.Width)
+            For Each Spalte As Integer In Spalten.Where(Function(i) Tabelle.GetColumnDisplayRectangle(i, False).Width > 0)
+                Assert.Equal(Tabelle.RectangleToScreen(Tabelle.GetColumnDisplayRectangle(Spalte, False)).X, Filter.RectangleToScreen(Filter.GetColumnDisplayRectangle(Spalte, False)).X)
+            Next
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub NeuFragtEinzelOderKomplexmittelUndBearbeitetEineNeueZeile()
         Using Fenster As KPAMain.KPAMainForm = Hauptfenster(mDatenbank)
             Dim Liste As SoldeNor.SoldeNorForm = Praeparateliste(Fenster)
