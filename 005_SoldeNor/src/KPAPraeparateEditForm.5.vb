@@ -264,9 +264,6 @@ Partial Public Class KPAPraeparateEditForm
     Next columnStyle
     ' Spaltenbreite automatisch setzten.
     GridNeuBinden(Me.ZusammensetzungGrid)
-    ' Mono's DataGrid edits a first row that an empty read-only grid does not have when it gets the
-    ' focus, unless its list takes no new rows; rows come only through the substance dialog.
-    CType(CType(Me.BindingContext(ZusammensetzungGrid.DataSource, ZusammensetzungGrid.DataMember), CurrencyManager).List, DataView).AllowNew = False
     AutoSizeDataGrid(Me.ZusammensetzungGrid, "ZUS_PRAEZIS")
 
   End Sub

@@ -206,6 +206,9 @@ Partial Public Class KPAPraeparateEditForm
         DataGrid.TableStyles.Add(Stil)
         DataGrid.DataSource = Nothing
         DataGrid.SetDataBinding(Quelle, Member)
+        ' Mono's DataGrid edits a first row that an empty read-only grid does not have when it gets the
+        ' focus, unless its list takes no new rows; the form adds rows only to the tables.
+        CType(CType(Me.BindingContext(Quelle, Member), CurrencyManager).List, DataView).AllowNew = False
     End Sub
 
     Public Sub AutoSizeDataGrid(ByVal DataGrid As DataGrid, ByVal ResizeToFitColumnMappingName As String)

@@ -367,6 +367,8 @@ Public Class PraeparatBearbeitenTests
             Dim Edit As SoldeNor.KPAPraeparateEditForm = Neu(Fenster, False)
             Kopf(Edit)
             Tippe(Edit, "SachbezeichnungTextBox", "Globuli comp.")
+            ' Ein Klick in die noch leere Tabelle der zugeordneten Masterdossiers.
+            Element(Of DataGrid)(Edit, "ZugeordneteMDGrid").Focus()
             Dim Auswahl As SoldeNor.KPAMasterdossiersHinzufuegenForm = Fenster.KPAMasterdossierHinzufuegenForm
             Dim Blatt As FarPoint.Win.Spread.SheetView = Element(Of FarPoint.Win.Spread.FpSpread)(Auswahl, "MasterdossierSpread").Sheets(0)
             Using d As New Dialoge()
