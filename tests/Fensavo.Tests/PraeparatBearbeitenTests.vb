@@ -538,11 +538,7 @@ Public Class PraeparatBearbeitenTests
     Private Sub Klicke(ByVal Tabelle As DataGrid, ByVal Zeile As Integer)
         Assert.True(Tabelle.Visible AndAlso Tabelle.Enabled)
         Dim Zelle As System.Drawing.Rectangle = Tabelle.GetCellBounds(Zeile, 1)
-        Dim Maus As New MouseEventArgs(MouseButtons.Left, 1, Zelle.X + 2, Zelle.Y + 2, 0)
-        For Each Ereignis In {"OnMouseDown", "OnMouseUp"}
-            GetType(Control).GetMethod(Ereignis, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Tabelle, {Maus})
-        Next
-        Application.DoEvents()
+        Mausklick(Tabelle, Zelle.X + 2, Zelle.Y + 2)
     End Sub
 
     ''' <summary>Die Zeilen, die die Tabelle zeigt: je Zeile die Texte der Spalten mit diesen Feldern.</summary>

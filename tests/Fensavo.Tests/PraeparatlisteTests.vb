@@ -67,12 +67,8 @@ Public Class PraeparatlisteTests
             Dim Tabelle As DataGridView = Anzeige(Liste, "PraeparateSpread"), Filter As DataGridView = Anzeige(Liste, "FilterSpread")
             ' Klicks auf den rechten Pfeil der Bildlaufleiste, bis sie am Ende steht.
             Dim Leiste As HScrollBar = Tabelle.Controls.OfType(Of HScrollBar)().Single()
-            Dim Pfeil As New MouseEventArgs(MouseButtons.Left, 1, Leiste.Width - 4, Leiste.Height \ 2, 0)
             For Klick As Integer = 1 To 10
-                For Each Ereignis As String In {"OnMouseDown", "OnMouseUp"}
-                    GetType(Control).GetMethod(Ereignis, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Leiste, {Pfeil})
-                Next
-                Application.DoEvents()
+                Mausklick(Leiste, Leiste.Width - 4, Leiste.Height \ 2)
             Next
             ' Die erste Spalte ist hinausgerollt, die letzte ganz zu sehen; die Filterzeile steht Spalte für Spalte darüber.
             Dim Spalten As Integer() = (From c In Tabelle.Columns.Cast(Of DataGridViewColumn)() Where c.Visible Select c.Index).ToArray()

@@ -40,6 +40,15 @@ Public Module Programm
         Return CType(Behaelter.Controls.Find(Name, True).First(), T)
     End Function
 
+    ''' <summary>Ein Klick der linken Maustaste an dieser Stelle des Steuerelements.</summary>
+    Public Sub Mausklick(ByVal Ziel As Control, ByVal X As Integer, ByVal Y As Integer)
+        Dim Maus As New MouseEventArgs(MouseButtons.Left, 1, X, Y, 0)
+        For Each Ereignis In {"OnMouseDown", "OnMouseUp"}
+            GetType(Control).GetMethod(Ereignis, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Ziel, {Maus})
+        Next
+        Application.DoEvents()
+    End Sub
+
     ''' <summary>Drückt den Knopf dieses Namens.</summary>
     Public Sub Druecke(ByVal Behaelter As Control, ByVal Name As String)
         Element(Of Button)(Behaelter, Name).PerformClick()
