@@ -491,7 +491,7 @@ namespace FarPoint.Win.Spread
             base.OnCellValueNeeded(e);
             if (Sheet == null || e.ColumnIndex >= Sheet.ColumnList.Count) return;
             if (Columns[e.ColumnIndex] is DataGridViewCheckBoxColumn)
-                e.Value = Sheet.GetValue(e.RowIndex, e.ColumnIndex) is bool value && value;
+                e.Value = Sheet.GetValue(e.RowIndex, e.ColumnIndex) is object value && !(value is DBNull) && Convert.ToDecimal(value) != 0;
             else e.Value = Sheet.GetText(e.RowIndex, e.ColumnIndex);
         }
 

@@ -81,6 +81,19 @@ Public Class PraeparatlisteTests
     End Sub
 
     <Fact>
+    Public Sub ValidiertIstAngekreuztWennDieDatenbankEinsHaelt()
+        Ausfuehren(mDatenbank, "UPDATE OFFLINE_PRP SET PRP_VALIDIERT = ? WHERE PRP_ID = ?", 1, "P1")
+        Ausfuehren(mDatenbank, "UPDATE OFFLINE_PRP SET PRP_VALIDIERT = ? WHERE PRP_ID = ?", 0, "P2")
+        Using Fenster As KPAMain.KPAMainForm = Hauptfenster(mDatenbank)
+            Dim Tabelle As DataGridView = Anzeige(Praeparateliste(Fenster), "PraeparateSpread")
+            Dim Spalte As DataGridViewColumn = Tabelle.Columns.Cast(Of DataGridViewColumn)().Single(Function(c) c.Visible AndAlso c.HeaderText = "Validiert")
+            Assert.IsType(Of DataGridViewCheckBoxColumn)(Spalte)
+            ' Zeile 0 ist P1 "Arnica D12", Zeile 1 P2 "Belladonna".
+            Assert.Equal({True, False}, {CBool(Tabelle(Spalte.Index, 0).Value), CBool(Tabelle(Spalte.Index, 1).Value)})
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub NeuFragtEinzelOderKomplexmittelUndBearbeitetEineNeueZeile()
         Using Fenster As KPAMain.KPAMainForm = Hauptfenster(mDatenbank)
             Dim Liste As SoldeNor.SoldeNorForm = Praeparateliste(Fenster)
