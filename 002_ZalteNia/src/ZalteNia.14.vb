@@ -103,9 +103,9 @@ Partial Public Class ZalteNia
         Catch ex As Exception
             Cancel = True
             If mDBType = DBTypeEnumeration.AccessDB Then
-                myOleDbTransaction.Rollback()
+                If myOleDbTransaction IsNot Nothing Then myOleDbTransaction.Rollback()
             Else
-                myOracleTransaction.Rollback()
+                If myOracleTransaction IsNot Nothing Then myOracleTransaction.Rollback()
             End If
             ' RejectChanges restores the rows deleted above, so the DataSet again matches the
             ' rolled-back database. It also discards any other unsaved edits in these tables.
@@ -205,9 +205,9 @@ Partial Public Class ZalteNia
         Catch ex As Exception
             Cancel = True
             If mDBType = DBTypeEnumeration.AccessDB Then
-                myAccessTransaction.Rollback()
+                If myAccessTransaction IsNot Nothing Then myAccessTransaction.Rollback()
             Else
-                myOracleTransaction.Rollback()
+                If myOracleTransaction IsNot Nothing Then myOracleTransaction.Rollback()
             End If
             MainDataSet.Tables("OFFLINE_PRP").RejectChanges()
             MainDataSet.Tables("OFFLINE_MDO").RejectChanges()
