@@ -229,11 +229,10 @@ Partial Public Class ZalteNia
             Fehler = True
 
             Dim Message As String
-            ' Falls back to the generic text when the exception has no message.
             If String.IsNullOrEmpty(ex.Message) Then
                 Message = ml_string(3, "Unerwarteter Fehler in ")
             Else
-                Message = ex.Message
+                Message = ml_string(3, "Unerwarteter Fehler in ")
             End If
             MessageBox.Show(Message & ClassModuleName & vbNewLine & ex.Message, ml_string(4, "Fehler!"), MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
