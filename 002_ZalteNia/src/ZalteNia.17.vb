@@ -57,8 +57,10 @@ Partial Public Class ZalteNia
                     ConcentrZusatz = ZUS_MENGE / 100
                 Case KonzentrationsEinheitEnumeration.Promille
                     ConcentrZusatz = ZUS_MENGE / 1000
-                Case KonzentrationsEinheitEnumeration.ppm, KonzentrationsEinheitEnumeration.ppb
-                    ConcentrZusatz = ZUS_MENGE / 1
+                Case KonzentrationsEinheitEnumeration.ppm
+                    ConcentrZusatz = ZUS_MENGE / 1000000
+                Case KonzentrationsEinheitEnumeration.ppb
+                    ConcentrZusatz = ZUS_MENGE / 1000000000
 
             End Select
 
@@ -476,10 +478,8 @@ Partial Public Class ZalteNia
                 BackupFileName.Append(Format(BackupTime, "dd"))
                 BackupFileName.Append(Format(BackupTime, "MMM"))
                 BackupFileName.Append(Format(BackupTime, "yyyy"))
-                ' "hh" is the 12-hour clock and "MMM" is the culture's abbreviated month name. A
-                ' run at the same clock time in the morning and in the evening of the same day
-                ' therefore produces the same name.
-                BackupFileName.Append(Format(BackupTime, "hh"))
+                ' "HH" is the 24-hour clock and "MMM" is the culture's abbreviated month name.
+                BackupFileName.Append(Format(BackupTime, "HH"))
                 BackupFileName.Append(Format(BackupTime, "mm"))
                 BackupFileName.Append(Format(BackupTime, "ss"))
                 BackupFileName.Append("_bak.mdb")
