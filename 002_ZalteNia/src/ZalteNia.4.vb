@@ -115,7 +115,7 @@ Partial Public Class ZalteNia
           OraAdapter.InsertCommand.Connection = OracleConnection
           OraAdapter.InsertCommand.CommandText = "Insert into OFFLINE_MDO(MDO_ID, MDO_NUMMER, MDO_BENENN, MDO_BESCHREIB, MDO_FIRST_EXPORTED, MDO_LAST_EXPORTED, MDO_LAST_SAVED, FBD_ID, MDS_ID, MDT_ID) VALUES (:MDO_ID, :MDO_NUMMER, :MDO_BENENN, :MDO_BESCHREIB, :MDO_FIRST_EXPORTED, :MDO_LAST_EXPORTED, :MDO_LAST_SAVED, :FBD_ID, :MDS_ID, :MDT_ID) "
           OraAdapter.InsertCommand.Parameters.Add(New OracleParameter(":MDO_ID", OracleType.VarChar, 36, "MDO_ID"))
-          OraAdapter.InsertCommand.Parameters.Add(New OracleParameter(":MDO_NUMMER", OracleType.Number, 12, "MDO_NUMMER"))
+          OraAdapter.InsertCommand.Parameters.Add(New OracleParameter(":MDO_NUMMER", OracleType.VarChar, 12, "MDO_NUMMER"))
           OraAdapter.InsertCommand.Parameters.Add(New OracleParameter(":MDO_BENENN", OracleType.VarChar, 255, "MDO_BENENN"))
           OraAdapter.InsertCommand.Parameters.Add(New OracleParameter(":MDO_BESCHREIB", OracleType.VarChar, 255, "MDO_BESCHREIB"))
           OraAdapter.InsertCommand.Parameters.Add(New OracleParameter(":MDO_FIRST_EXPORTED", OracleType.Timestamp, 6, "MDO_FIRST_EXPORTED"))
