@@ -118,10 +118,10 @@ Partial Public Class ZalteNia
                         False, CType(0, Byte), CType(0, Byte), "ZUS_PRAEZIS", DataRowVersion.Current, Nothing))
                     OleApapter.UpdateCommand.Parameters.Add(New OleDb.OleDbParameter("@ZUS_PRAEZIS_2", OleDb.OleDbType.VarChar, 65536, System.Data.ParameterDirection.Input, _
                         False, CType(0, Byte), CType(0, Byte), "ZUS_PRAEZIS_2", DataRowVersion.Current, Nothing))
-                    ' Unlike the other SET parameters, PRP_ID is bound to the Original version, so
-                    ' a changed PRP_ID in the DataRow is written back as its loaded value.
+                    ' Like the other SET parameters, PRP_ID is bound to the Current version, so
+                    ' a changed PRP_ID in the DataRow is written back.
                     OleApapter.UpdateCommand.Parameters.Add(New OleDb.OleDbParameter("@PRP_ID", OleDb.OleDbType.VarChar, 36, System.Data.ParameterDirection.Input, _
-                        False, CType(0, Byte), CType(0, Byte), "PRP_ID", DataRowVersion.Original, Nothing))
+                        False, CType(0, Byte), CType(0, Byte), "PRP_ID", DataRowVersion.Current, Nothing))
                     OleApapter.UpdateCommand.Parameters.Add(New OleDb.OleDbParameter("@POT_ID", OleDb.OleDbType.Numeric, 0, System.Data.ParameterDirection.Input, _
                         False, CType(19, Byte), CType(0, Byte), "POT_ID", DataRowVersion.Current, Nothing))
                     OleApapter.UpdateCommand.Parameters.Add(New OleDb.OleDbParameter("@QUA_ID", OleDb.OleDbType.Numeric, 0, System.Data.ParameterDirection.Input, _
@@ -184,8 +184,8 @@ Partial Public Class ZalteNia
                     Adapter.InsertCommand.Parameters.Add(New OracleClient.OracleParameter(":ZUS_ID", OracleClient.OracleType.VarChar, 36, "ZUS_ID"))
                     Adapter.InsertCommand.Parameters.Add(New OracleClient.OracleParameter(":ZUS_POT_HOEHE", OracleClient.OracleType.Number, 10, "ZUS_POT_HOEHE"))
                     Adapter.InsertCommand.Parameters.Add(New OracleClient.OracleParameter(":ZUS_MENGE", OracleClient.OracleType.Number, 10, "ZUS_MENGE"))
-                    Adapter.InsertCommand.Parameters.Add(New OracleClient.OracleParameter(":ZUS_PRAEZIS", OracleClient.OracleType.VarChar, 36, "ZUS_PRAEZIS"))
-                    Adapter.InsertCommand.Parameters.Add(New OracleClient.OracleParameter(":ZUS_PRAEZIS_2", OracleClient.OracleType.VarChar, 36, "ZUS_PRAEZIS_2"))
+                    Adapter.InsertCommand.Parameters.Add(New OracleClient.OracleParameter(":ZUS_PRAEZIS", OracleClient.OracleType.VarChar, 400, "ZUS_PRAEZIS"))
+                    Adapter.InsertCommand.Parameters.Add(New OracleClient.OracleParameter(":ZUS_PRAEZIS_2", OracleClient.OracleType.VarChar, 400, "ZUS_PRAEZIS_2"))
                     Adapter.InsertCommand.Parameters.Add(New OracleClient.OracleParameter(":PRP_ID", OracleClient.OracleType.VarChar, 36, "PRP_ID"))
                     Adapter.InsertCommand.Parameters.Add(New OracleClient.OracleParameter(":POT_ID", OracleClient.OracleType.Number, 19, "POT_ID"))
                     Adapter.InsertCommand.Parameters.Add(New OracleClient.OracleParameter(":QUA_ID", OracleClient.OracleType.Number, 19, "QUA_ID"))
@@ -312,8 +312,10 @@ Partial Public Class ZalteNia
 #Region "Ora"
                     Adapter.SelectCommand = New OracleClient.OracleCommand
                     Adapter.SelectCommand.Connection = OracleConnection
+                    Adapter.SelectCommand.CommandText = "Select STFMLD_ID, POT_ID, POTENZ, STF_ID, GAF_ID, POT_ID, STFMLD_POT_HOEHE"
+                    Adapter.SelectCommand.CommandText &= " from V_SPEZIFISCHE_POTENZ "
 
-                    Me.mPraeparatZusammensetzungAdapter = Adapter
+                    Me.mSpezifischePotenzAdapter = Adapter
 #End Region 'Ora
             End Select
 
