@@ -201,7 +201,8 @@ Partial Public Class ZalteNia
                                                       "WHERE (HVF_ID = @HVF_ID) AND (HVF_NAME = @Original_HVF_NAME OR @Original_HVF_NAME IS NULL AND HVF_NAME IS NULL) " & _
                                                       "AND (HVF_MSGKEY = @Original_HVF_MSGKEY OR @Original_HVF_MSGKEY IS NULL AND HVF_MSGKEY IS NULL) " & _
                                                       "AND (HVF_MD_REQUIRED = @Original_HVF_MD_REQUIRED OR @Original_HVF_MD_REQUIRED IS NULL AND HVF_MD_REQUIRED IS NULL) " & _
-                                                      "AND (HVF_SOR_IDX = @Original_HVF_SOR_IDX OR @Original_HVF_SOR_IDX IS NULL AND HVF_SOR_IDX IS NULL)"
+                                                      "AND (HVF_SOR_IDX = @Original_HVF_SOR_IDX OR @Original_HVF_SOR_IDX IS NULL AND HVF_SOR_IDX IS NULL) " & _
+                                                      "AND (HVF_HVS_ID = @Original_HVF_HVS_ID OR @Original_HVF_HVS_ID IS NULL AND HVF_HVS_ID IS NULL)"
 
             OleDbAdapter.UpdateCommand.Parameters.Add(New OleDbParameter("@HVF_ID", OleDbType.Numeric, 0, "HVF_ID"))
             OleDbAdapter.UpdateCommand.Parameters.Add(New OleDbParameter("@HVF_NAME", OleDbType.VarChar, 50, "HVF_NAME"))
