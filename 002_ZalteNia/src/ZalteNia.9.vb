@@ -58,10 +58,11 @@ Partial Public Class ZalteNia
                     mOleDbDataAdapter.UpdateCommand = New OleDbCommand()
                     mOleDbDataAdapter.UpdateCommand.Connection = mAccessConnection
                     mOleDbDataAdapter.UpdateCommand.CommandText = "UPDATE STOFF_SYNONYM SET " & _
-                    "STF_ID, STB_ID " & _
-                    "WHERE (STF_ID = @Original_STF_ID) AND (STB_ID = @Original_STB_ID OR @Original_STB_ID IS NULL AND STB_ID IS NULL)_"
+                    "STF_ID = @STF_ID, STB_ID = @STB_ID " & _
+                    "WHERE (STF_ID = @Original_STF_ID) AND (STB_ID = @Original_STB_ID OR @Original_STB_ID IS NULL AND STB_ID IS NULL)"
                     mOleDbDataAdapter.UpdateCommand.Parameters.Add(New OleDbParameter("@STF_ID", OleDbType.VarChar, 36, "STF_ID"))
                     mOleDbDataAdapter.UpdateCommand.Parameters.Add(New OleDbParameter("@STB_ID", OleDbType.VarChar, 36, ParameterDirection.Input, False, CType(0, Byte), CType(0, Byte), "STB_ID", DataRowVersion.Current, Nothing))
+                    mOleDbDataAdapter.UpdateCommand.Parameters.Add(New OleDbParameter("@Original_STF_ID", OleDbType.VarChar, 36, ParameterDirection.Input, False, CType(0, Byte), CType(0, Byte), "STF_ID", DataRowVersion.Original, Nothing))
                     mOleDbDataAdapter.UpdateCommand.Parameters.Add(New OleDbParameter("@Original_STB_ID", OleDbType.VarChar, 36, ParameterDirection.Input, False, CType(0, Byte), CType(0, Byte), "STB_ID", DataRowVersion.Original, Nothing))
 
                     mOleDbDataAdapter.InsertCommand = New OleDbCommand()
@@ -76,17 +77,16 @@ Partial Public Class ZalteNia
 
                     mOleDbDataAdapter.DeleteCommand = New OleDbCommand()
                     mOleDbDataAdapter.DeleteCommand.Connection = AccessConnection
-                    ' The delete matches on STF_ID alone, so it removes every synonym row of
-                    ' that substance. Example: if two rows share one STF_ID and both are
-                    ' deleted in the table, the first DELETE affects 2 rows. The second
-                    ' affects 0, and the adapter reports that as a DBConcurrencyException.
+                    ' The delete matches on STF_ID and STB_ID, so it removes only the chosen
+                    ' synonym row of that substance.
                     mOleDbDataAdapter.DeleteCommand.CommandText = "DELETE FROM STOFF_SYNONYM " & _
-                    "WHERE (STF_ID = @STF_ID)"
+                    "WHERE (STF_ID = @STF_ID) AND (STB_ID = @STB_ID OR @STB_ID IS NULL AND STB_ID IS NULL)"
                     Dim mParam = mOleDbDataAdapter.DeleteCommand.Parameters.Add(New OleDbParameter("@STF_ID", OleDbType.VarChar, 36))
                     mParam.SourceColumn = "STF_ID"
                     ' A deleted DataRow only has its Original version, so the key must be read
                     ' from Original; asking for Current on a deleted row throws.
                     mParam.SourceVersion = DataRowVersion.Original
+                    mOleDbDataAdapter.DeleteCommand.Parameters.Add(New OleDbParameter("@STB_ID", OleDbType.VarChar, 36, ParameterDirection.Input, False, CType(0, Byte), CType(0, Byte), "STB_ID", DataRowVersion.Original, Nothing))
                     mStoffSynonymExImpAdapter = mOleDbDataAdapter
             End Select
 
@@ -321,7 +321,7 @@ Partial Public Class ZalteNia
             mOleDbDataAdapter.UpdateCommand.Parameters.Add(New OleDbParameter("@MSG_LANGUAGE_ID", OleDbType.VarChar, 2, ParameterDirection.Input, False, CType(0, Byte), CType(0, Byte), "MSG_LANGUAGE_ID", DataRowVersion.Current, Nothing))
             mOleDbDataAdapter.UpdateCommand.Parameters.Add(New OleDbParameter("@MSG_KEY", OleDbType.VarChar, 50, ParameterDirection.Input, False, CType(0, Byte), CType(0, Byte), "MSG_KEY", DataRowVersion.Current, Nothing))
             mOleDbDataAdapter.UpdateCommand.Parameters.Add(New OleDbParameter("@MSG_DISPLAY", OleDbType.VarChar, 50, ParameterDirection.Input, False, CType(0, Byte), CType(0, Byte), "MSG_DISPLAY", DataRowVersion.Current, Nothing))
-            mOleDbDataAdapter.UpdateCommand.Parameters.Add(New OleDbParameter("@Original_MSG_ID", OleDbType.Integer, 0, "MSG_ID"))
+            mOleDbDataAdapter.UpdateCommand.Parameters.Add(New OleDbParameter("@Original_MSG_ID", OleDbType.Integer, 0, ParameterDirection.Input, False, CType(0, Byte), CType(0, Byte), "MSG_ID", DataRowVersion.Original, Nothing))
 
             mOleDbDataAdapter.InsertCommand = New OleDbCommand()
             mOleDbDataAdapter.InsertCommand.Connection = AccessConnection
