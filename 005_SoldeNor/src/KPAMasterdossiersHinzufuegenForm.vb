@@ -72,6 +72,7 @@ Public Class KPAMasterdossiersHinzufuegenForm
         Dim ProcName As String = "'" & mModuleName & "UebernehmenButton_Click'"
         Dim tmpRow As DataRow
         Dim tmpRange As FarPoint.Win.Spread.Model.CellRange
+        Dim tmpRowIndex As Integer
         Dim tmpMDOCurrencyManager As CurrencyManager
 
         ' The selected grid row number is used directly as an index into this manager's List, so
@@ -79,24 +80,26 @@ Public Class KPAMasterdossiersHinzufuegenForm
         tmpMDOCurrencyManager = Me.BindingContext(MasterdossierSpread.DataSource)
 
         Try
-            ' One link row is added per selection range, taken from the range's first row.
+            ' One link row is added per selected row of each selection range.
             ' MultiSelect, set in FormatForm, is what allows several ranges.
             For Each tmpRange In MasterdossierSpread_Sheet1.GetSelections
-                tmpRow = mZalteNia.MainDataSet.Tables("OFFLINE_PRAEP_MDS").NewRow
-                ' The product being edited is the OFFLINE_PRP row at BindingManager.Position.
-                tmpRow("PRP_ID") = mZalteNia.MainDataSet.Tables("OFFLINE_PRP").Rows(BindingManager.Position)("PRP_ID")
-                tmpRow("MDO_ID") = DirectCast(tmpMDOCurrencyManager.List(tmpRange.Row), DataRowView).Row("MDO_ID")
-                tmpRow("MDO_NUMMER") = mZalteNia.GetMDONummer(CStr(tmpRow("MDO_ID")))
-                tmpRow("MDO_BENENN") = mZalteNia.GetMDOBenennung(CStr(tmpRow("MDO_ID")))
-                tmpRow("MDO_BESCHREIB") = mZalteNia.GetMDOBeschreibung(CStr(tmpRow("MDO_ID")))
-                tmpRow("MDT_ID") = mZalteNia.GetMDOTypID(CStr(tmpRow("MDO_ID")))
-                ' This must come after MDT_ID is set on the line above. CInt throws if the type
-                ' lookup returned DBNull.
-                tmpRow("MDT_NAME") = mZalteNia.GetMDOTypName(CInt(tmpRow("MDT_ID")))
-                ' Each row is added inside the loop, so rows added before an exception stay in
-                ' OFFLINE_PRAEP_MDS and the grid refresh below is skipped. Nothing here skips a
-                ' dossier that is already linked to the product.
-                mZalteNia.MainDataSet.Tables("OFFLINE_PRAEP_MDS").Rows.Add(tmpRow)
+                For tmpRowIndex = tmpRange.Row To tmpRange.Row + tmpRange.RowCount - 1
+                    tmpRow = mZalteNia.MainDataSet.Tables("OFFLINE_PRAEP_MDS").NewRow
+                    ' The product being edited is the OFFLINE_PRP row at BindingManager.Position.
+                    tmpRow("PRP_ID") = mZalteNia.MainDataSet.Tables("OFFLINE_PRP").Rows(BindingManager.Position)("PRP_ID")
+                    tmpRow("MDO_ID") = DirectCast(tmpMDOCurrencyManager.List(tmpRowIndex), DataRowView).Row("MDO_ID")
+                    tmpRow("MDO_NUMMER") = mZalteNia.GetMDONummer(CStr(tmpRow("MDO_ID")))
+                    tmpRow("MDO_BENENN") = mZalteNia.GetMDOBenennung(CStr(tmpRow("MDO_ID")))
+                    tmpRow("MDO_BESCHREIB") = mZalteNia.GetMDOBeschreibung(CStr(tmpRow("MDO_ID")))
+                    tmpRow("MDT_ID") = mZalteNia.GetMDOTypID(CStr(tmpRow("MDO_ID")))
+                    ' This must come after MDT_ID is set on the line above. CInt throws if the type
+                    ' lookup returned DBNull.
+                    tmpRow("MDT_NAME") = mZalteNia.GetMDOTypName(CInt(tmpRow("MDT_ID")))
+                    ' Each row is added inside the loop, so rows added before an exception stay in
+                    ' OFFLINE_PRAEP_MDS and the grid refresh below is skipped. Nothing here skips a
+                    ' dossier that is already linked to the product.
+                    mZalteNia.MainDataSet.Tables("OFFLINE_PRAEP_MDS").Rows.Add(tmpRow)
+                Next tmpRowIndex
             Next tmpRange
             ' Runs only when every selected dossier was added without error.
             mKPAGlobals.FormatEditPraeparatMasterdossierGridDelegateInvoked()
@@ -134,6 +137,7 @@ Public Class KPAMasterdossiersHinzufuegenForm
             'Setze den DefaultBindingManager auf das aktuelle DataSet
             mBindingManager = CType(Me.BindingContext.Item(mZalteNia.MainDataSet, "OFFLINE_MDO"), BindingManagerBase)
         Catch ex As Exception
+            errOccured = True
             MessageBox.Show(ml_string(49, "Unerwarteter Fehler in ") & ProcName & vbNewLine & ex.Message, _
                             ml_string(50, "Fehler!"), MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
