@@ -259,10 +259,10 @@ Partial Public Class KPAPraeparateEditForm
             adjustAvailableGalenicForm()
 
             If GalenischeFormComboBox.Items.Count > 0 And Not IsNothing(mPRP_Row) Then
-                ' FindString returns the first item whose text starts with GAF_NAME, ignoring
+                ' FindStringExact returns the first item whose text equals GAF_NAME, ignoring
                 ' case. With no match it returns -1, which leaves the combo box without a
                 ' selection.
-                GalenischeFormComboBox.SelectedIndex = GalenischeFormComboBox.FindString(CType(mPRP_Row("GAF_NAME"), String))
+                GalenischeFormComboBox.SelectedIndex = GalenischeFormComboBox.FindStringExact(CType(mPRP_Row("GAF_NAME"), String))
             End If
 
             ' ComboBox and Grid-Row are synchronised through Databindings
