@@ -263,11 +263,13 @@ Partial Public Class KPAPraeparateEditForm
             StoffForm.DoDataBindings()
             StoffForm.FormatForm()
             If Not ReadOnlyModus Then
-                Me.ZalteNia.MainDataSet.Tables("OFFLINE_ZUS").Rows(StoffForm.BindingManager.Position).BeginEdit()
+                ZusZeile.BeginEdit()
             End If
             If StoffForm.ShowDialog(Me) = DialogResult.OK Then
                 ZusZeile("POT_CODE") = Me.ZalteNia.GetPotCode(CInt(ZusZeile("POT_ID")))
-                ZusZeile("ZUE_NAME") = Me.ZalteNia.GetZUSEinheitName(CInt(ZusZeile("ZUE_ID")))
+                If Not Einzelmittel Then
+                    ZusZeile("ZUE_NAME") = Me.ZalteNia.GetZUSEinheitName(CInt(ZusZeile("ZUE_ID")))
+                End If
                 ZusZeile("QUA_NAME") = Me.ZalteNia.GetQualtitaetsmonographieName(CInt(ZusZeile("QUA_ID")))
                 ZusZeile("HVF_NAME") = Me.ZalteNia.GetHVFName(CInt(ZusZeile("HVF_ID")))
                 ZusZeile("HVF_MD_REQUIRED") = Me.ZalteNia.GetHVFMDRequired(CInt(ZusZeile("HVF_ID")))
