@@ -300,40 +300,39 @@ Partial Public Class KPAPraeparateEditForm
 
                 ' get the column's width
                 Dim cmA As CurrencyManager = CType(Me.BindingContext(DataGrid.DataSource, DataGrid.DataMember), CurrencyManager)
-                Dim g As Graphics = Graphics.FromHwnd(DataGrid.Handle)
-                Dim sf As New StringFormat(StringFormat.GenericTypographic)
-                Dim col_width As Double
-                ' The 500-pixel layout width makes longer text wrap, so a measured width stays at
-                ' about 500 or less.
-                Dim total_width As SizeF = g.MeasureString(ColumnStyle.HeaderText, DataGrid.Font, 500, sf)
-                col_width = total_width.Width
+                Using g As Graphics = Graphics.FromHwnd(DataGrid.Handle), sf As New StringFormat(StringFormat.GenericTypographic)
+                    Dim col_width As Double
+                    ' The 500-pixel layout width makes longer text wrap, so a measured width stays at
+                    ' about 500 or less.
+                    Dim total_width As SizeF = g.MeasureString(ColumnStyle.HeaderText, DataGrid.Font, 500, sf)
+                    col_width = total_width.Width
 
-                Dim row As Integer
-                Dim txt As String
-                For row = 0 To cmA.List.Count - 1
-                    ' Nothing and DBNull cells add no width.
-                    If Not (CType(DataGrid(row, ColIndex), Object) Is Nothing Or CType(DataGrid(row, ColIndex), Object) Is System.DBNull.Value) Then
-                        If DataGrid(row, ColIndex).GetType.ToString = "System.Double" Then
-                            If Not DoubleAsDefaultDisplay Then
-                                ' Doubles are measured without trailing zeros and with up to 31
-                                ' decimals, unless DoubleAsDefaultDisplay asks for the plain
-                                ' string conversion.
-                                txt = Format(CType(DataGrid(row, ColIndex), Double), "0.###############################")
+                    Dim row As Integer
+                    Dim txt As String
+                    For row = 0 To cmA.List.Count - 1
+                        ' Nothing and DBNull cells add no width.
+                        If Not (CType(DataGrid(row, ColIndex), Object) Is Nothing Or CType(DataGrid(row, ColIndex), Object) Is System.DBNull.Value) Then
+                            If DataGrid(row, ColIndex).GetType.ToString = "System.Double" Then
+                                If Not DoubleAsDefaultDisplay Then
+                                    ' Doubles are measured without trailing zeros and with up to 31
+                                    ' decimals, unless DoubleAsDefaultDisplay asks for the plain
+                                    ' string conversion.
+                                    txt = Format(CType(DataGrid(row, ColIndex), Double), "0.###############################")
+                                Else
+                                    txt = CType(DataGrid(row, ColIndex), String)
+                                End If
                             Else
                                 txt = CType(DataGrid(row, ColIndex), String)
                             End If
-                        Else
-                            txt = CType(DataGrid(row, ColIndex), String)
+                            total_width = g.MeasureString(txt, DataGrid.Font, 500, _
+                                sf)
+                            If total_width.Width > col_width Then _
+                                col_width = total_width.Width
                         End If
-                        total_width = g.MeasureString(txt, DataGrid.Font, 500, _
-                            sf)
-                        If total_width.Width > col_width Then _
-                            col_width = total_width.Width
-                    End If
-                Next row
-                col_width += 10
-                g.Dispose()
-                Return col_width
+                    Next row
+                    col_width += 10
+                    Return col_width
+                End Using
 
             End With
 
