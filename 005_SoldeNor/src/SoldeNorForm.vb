@@ -402,6 +402,7 @@ Public Class SoldeNorForm
 
         Finally
             Cursor = Cursors.Default
+            PraeparateArt.Dispose()
         End Try
 
     End Sub
@@ -567,8 +568,8 @@ Public Class SoldeNorForm
 
     ''' <summary>
     ''' Runs before an auto sort. Full-row ranges (ColumnCount -1) are stored in FPSelectionModel2
-    ''' with their start row turned into a model row. Cell or column selections are dropped.
-    ''' RowCount is kept as it is.
+    ''' row by row, each view row turned into its model row. Cell or column selections are dropped.
+    ''' Each stored range covers one row.
     ''' </summary>
     Private Sub PraeparateSpread_AutoSortingColumn(ByVal sender As System.Object, ByVal e As FarPoint.Win.Spread.AutoSortingColumnEventArgs)
 
@@ -584,7 +585,10 @@ Public Class SoldeNorForm
             Dim sr As CellRange
             For Each sr In FPSelectionModel
                 If sr.ColumnCount = -1 Then
-                    FPSelectionModel2.AddSelection(e.Sheet.GetModelRowFromViewRow(sr.Row), sr.Column, sr.RowCount, sr.ColumnCount)
+                    Dim viewRow As Integer
+                    For viewRow = sr.Row To sr.Row + sr.RowCount - 1
+                        FPSelectionModel2.AddSelection(e.Sheet.GetModelRowFromViewRow(viewRow), sr.Column, 1, sr.ColumnCount)
+                    Next viewRow
                 End If
             Next sr
 
