@@ -62,7 +62,9 @@ Public Class MINEMEXSplashForm
         Try
             StartFensavo()
         Catch ex As Exception
-            ' do nothing
+            Cursor = Cursors.Default
+            MessageBox.Show(Me, ex.Message, Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            DialogResult = DialogResult.Cancel
         Finally
             Cursor = Cursors.Default
         End Try
