@@ -1038,9 +1038,9 @@ Public Class KPAMainForm
             ' their last AcceptChanges, not only edits made by the export.
             Select Case Me.ZalteNia.DBType
                 Case Global.ZalteNia.ZalteNia.DBTypeEnumeration.Oracle
-                    OraTransaction.Rollback()
+                    If OraTransaction IsNot Nothing Then OraTransaction.Rollback()
                 Case Global.ZalteNia.ZalteNia.DBTypeEnumeration.Access
-                    AccessTransaction.Rollback()
+                    If AccessTransaction IsNot Nothing Then AccessTransaction.Rollback()
             End Select
             'Änderungen verwerfen bei Fehler
             Me.ZalteNia.MainDataSet.Tables("OFFLINE_PRP").RejectChanges()
