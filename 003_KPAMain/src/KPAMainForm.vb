@@ -878,6 +878,8 @@ Public Class KPAMainForm
                 End If
             Next
         End With
+        DataBaseEinheit.Dispose()
+        SF.Dispose()
         'Return the width of the column
         Return ColWidth
 
