@@ -702,7 +702,7 @@ Public Class FensavoDBUpdater
       BackupDBPath.Append(Info.DirectoryName)
       BackupDBPath.Append(Path.DirectorySeparatorChar)
       ' Only the text before the first dot is kept. For example, "fensavo.v2.mdb" gives "fensavo",
-      ' and the backup is written as "fensavo_<ddMMMyyyyhhmmss>_bak.mdb" in the same folder.
+      ' and the backup is written as "fensavo_<ddMMMyyyyHHmmss>_bak.mdb" in the same folder.
       BackupDBPath.Append(Split(Info.Name, ".")(0))
       BackupDBPath.Append("_")
       BackupDBPath.Append(Format(Time, "dd"))
@@ -710,9 +710,8 @@ Public Class FensavoDBUpdater
       ' the system language.
       BackupDBPath.Append(Format(Time, "MMM"))
       BackupDBPath.Append(Format(Time, "yyyy"))
-      ' "hh" is the 12-hour clock: 14:05:09 and 02:05:09 both give "020509". Two runs exactly
-      ' twelve hours apart on the same day therefore produce the same backup name.
-      BackupDBPath.Append(Format(Time, "hh"))
+      ' "HH" is the 24-hour clock.
+      BackupDBPath.Append(Format(Time, "HH"))
       BackupDBPath.Append(Format(Time, "mm"))
       BackupDBPath.Append(Format(Time, "ss"))
       BackupDBPath.Append("_bak.mdb")
