@@ -227,7 +227,7 @@ Partial Class KPAMasterdossiersHinzufuegenForm
         Me.AbbrechenButton.Anchor = CType(resources.GetObject("AbbrechenButton.Anchor"), System.Windows.Forms.AnchorStyles)
         Me.AbbrechenButton.BackColor = System.Drawing.Color.LightSteelBlue
         Me.AbbrechenButton.BackgroundImage = CType(resources.GetObject("AbbrechenButton.BackgroundImage"), System.Drawing.Image)
-        Me.AbbrechenButton.DialogResult = System.Windows.Forms.DialogResult.OK
+        Me.AbbrechenButton.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.AbbrechenButton.Dock = CType(resources.GetObject("AbbrechenButton.Dock"), System.Windows.Forms.DockStyle)
         Me.AbbrechenButton.Enabled = CType(resources.GetObject("AbbrechenButton.Enabled"), Boolean)
         Me.AbbrechenButton.FlatStyle = CType(resources.GetObject("AbbrechenButton.FlatStyle"), System.Windows.Forms.FlatStyle)

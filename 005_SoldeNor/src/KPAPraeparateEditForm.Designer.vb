@@ -685,7 +685,7 @@ Partial Class KPAPraeparateEditForm
         'AbbrechenButton
         '
         Me.AbbrechenButton.BackColor = System.Drawing.Color.LightSteelBlue
-        Me.AbbrechenButton.DialogResult = System.Windows.Forms.DialogResult.OK
+        Me.AbbrechenButton.DialogResult = System.Windows.Forms.DialogResult.Cancel
         resources.ApplyResources(Me.AbbrechenButton, "AbbrechenButton")
         Me.AbbrechenButton.Name = "AbbrechenButton"
         Me.AbbrechenButton.UseVisualStyleBackColor = False
