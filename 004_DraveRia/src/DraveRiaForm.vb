@@ -325,6 +325,7 @@ Public Class DraveRiaForm
   Private Sub MasterdossierSpread_AutoSortingColumn(sender As Object, e As FarPoint.Win.Spread.AutoSortingColumnEventArgs)
     Dim CurrentAction As String = "'" & Me.mModuleName & "MasterdossierSpread_AutoSortingColumn'"
     Dim range As FarPoint.Win.Spread.Model.CellRange
+    Dim viewRow As Integer
 
     Try
 
@@ -337,7 +338,9 @@ Public Class DraveRiaForm
       ' die Selectionrows aus der ViewSicht auf die ModelSicht umrechnen
       For Each range In FPSelectionModel
         If range.ColumnCount = -1 Then
-          FPSelectionModel2.AddSelection(e.Sheet.GetModelRowFromViewRow(range.Row), range.Column, range.RowCount, range.ColumnCount)
+          For viewRow = range.Row To range.Row + range.RowCount - 1
+            FPSelectionModel2.AddSelection(e.Sheet.GetModelRowFromViewRow(viewRow), range.Column, 1, range.ColumnCount)
+          Next viewRow
         End If
       Next range
 
