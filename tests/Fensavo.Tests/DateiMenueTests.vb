@@ -27,6 +27,8 @@ Public Class DateiMenueTests
         Dim Programm As String = AppDomain.CurrentDomain.BaseDirectory
         Dim Datenbank As String = Path.Combine(Programm, "Fensavo.mdb")
         File.Copy(mDatenbank, Datenbank, True)
+        ' Ein zweites Synonym desselben Stoffes, das die neuen Stammdaten nicht mehr haben.
+        Ausfuehren(Datenbank, "INSERT INTO STOFF_SYNONYM (STF_ID, STB_ID) VALUES (?, ?)", "S1", "B2")
         Dim Meldungen As New List(Of String)
         Using Fenster As KPAMain.KPAMainForm = Hauptfenster("")
             ' Nein zur Übersicht der Änderungen: nichts wird geschrieben.
@@ -55,6 +57,7 @@ Public Class DateiMenueTests
         Assert.Equal("Arnica montana", Abfrage(Datenbank, "SELECT STB_NAME FROM STOFF, STOFF_BEZEICHNUNG WHERE STOFF.STB_ID = STOFF_BEZEICHNUNG.STB_ID AND STF_ID = ?", "S1"))
         Assert.Equal("7", Abfrage(Datenbank, "SELECT PARAM_VALUE FROM FENSAVO_PARAMS WHERE PARAM_NAME = ?", "has.version"))
         Assert.Equal("TRUE", Abfrage(Datenbank, "SELECT PARAM_VALUE FROM FENSAVO_PARAMS WHERE PARAM_NAME = ?", "CheckPraeparate"))
+        Assert.Equal("B1", Abfrage(Datenbank, "SELECT group_concat(STB_ID) FROM STOFF_SYNONYM WHERE STF_ID = ?", "S1"))
     End Sub
 
     <Fact>
