@@ -428,6 +428,24 @@ Public Class PraeparatBearbeitenTests
     End Sub
 
     <Fact>
+    Public Sub EinGewaehlterBlockOrdnetJedesSeinerMasterdossiersZu()
+        Ausfuehren(mDatenbank, "INSERT INTO OFFLINE_MDO (MDO_ID, MDO_NUMMER, MDO_BENENN, FBD_ID, MDS_ID, MDT_ID) VALUES ('M3', 'MD-3', 'Globuli', 'F1', 0, 1)")
+        Using Fenster As KPAMain.KPAMainForm = Hauptfenster(mDatenbank)
+            Dim Edit As SoldeNor.KPAPraeparateEditForm = Neu(Fenster, False)
+            Kopf(Edit)
+            Tippe(Edit, "SachbezeichnungTextBox", "Globuli comp.")
+            Using d As New Dialoge()
+                d.Knopf("Yes")
+                Druecke(Edit, "MasterdossierHinzufuegenButton")
+            End Using
+            ' Ein Block aus beiden Zeilen, wie beim Ziehen über sie.
+            Element(Of FarPoint.Win.Spread.FpSpread)(Fenster.KPAMasterdossierHinzufuegenForm, "MasterdossierSpread").Sheets(0).Models.Selection.SetSelection(0, -1, 2, -1)
+            Druecke(Fenster.KPAMasterdossierHinzufuegenForm, "UebernehmenButton")
+            Assert.Equal({"MD-1", "MD-3"}, Zeilen(Edit, "ZugeordneteMDGrid", "MDO_NUMMER"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub PraezisierungenDerApplikationsartWerdenPerKlickZugeordnetUndEntfernt()
         Using Fenster As KPAMain.KPAMainForm = Hauptfenster(mDatenbank)
             Dim Edit As SoldeNor.KPAPraeparateEditForm = Neu(Fenster, False)
