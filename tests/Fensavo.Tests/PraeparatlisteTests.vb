@@ -283,6 +283,20 @@ Public Class PraeparatlisteTests
     End Sub
 
     <Fact>
+    Public Sub SortierenBehaeltJedeZeileEinesGewaehltenBlocks()
+        Praeparat("P3", "Arnica D30", "S1", 0)
+        Using Fenster As KPAMain.KPAMainForm = Hauptfenster(mDatenbank)
+            Dim Liste As SoldeNor.SoldeNorForm = Praeparateliste(Fenster)
+            Kopf(Liste, "Sachbezeichnung")
+            ' Ein Block aus Arnica D12 und Arnica D30, danach absteigend sortiert.
+            Gitter(Liste, "PraeparateSpread").Sheets(0).Models.Selection.SetSelection(0, -1, 2, -1)
+            Kopf(Liste, "Sachbezeichnung")
+            Druecke(Liste, "KopierenButton")
+        End Using
+        Assert.Equal("Arnica D12, Arnica D12, Arnica D30, Arnica D30, Belladonna", Abfrage(mDatenbank, "SELECT group_concat(PRP_SACHBEZ, ', ') FROM (SELECT PRP_SACHBEZ FROM OFFLINE_PRP ORDER BY PRP_SACHBEZ)"))
+    End Sub
+
+    <Fact>
     Public Sub WordExportFuelltDieVorlageUndSpeichertImExportordner()
         Ausfuehren(mDatenbank, "INSERT INTO OFFLINE_ZUS (ZUS_ID, PRP_ID, STF_ID, POT_ID, ZUS_POT_HOEHE, ZUS_MENGE, ZUE_ID, QUA_ID, HVF_ID, ZUS_PRAEZIS, ZUS_PRAEZIS_2) VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?)",
                    "Z2", "P1", "S1", 2, 30, 2, 11, 2, 1, "Blüten", "frisch")
