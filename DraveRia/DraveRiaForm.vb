@@ -139,7 +139,7 @@ Public Class DraveRiaForm
     Me.ZalteNia.MainDataSet.Tables("OFFLINE_MDO").Rows.Add(NewRow)
     NewRow("MDO_ID") = Me.mMINEMEXGlobals.KPAEncryption.CreateGUID
     ' MDS_ID 0 is the value FreigebenButton_Click requires, so a new row can be released.
-    NewRow("MDS_ID") = 0
+    NewRow("MDS_ID") = KPAGlobals.KPAGlobals.MasterdossierStatusEnumeration.Neu
 
     Me.DoDataBindings()
     FormatForm(True)
@@ -263,7 +263,7 @@ Public Class DraveRiaForm
             DataRow = Me.ZalteNia.MainDataSet.Tables("OFFLINE_MDO").Rows(RowIndex)
             ' AndAlso means MasterdossierFreigeben is called only for rows with MDS_ID 0. The
             ' count rises only when that call returns True.
-            If CInt(DataRow("MDS_ID")) = 0 AndAlso Me.ZalteNia.MasterdossierFreigeben(DataRow) Then
+            If CInt(DataRow("MDS_ID")) = KPAGlobals.KPAGlobals.MasterdossierStatusEnumeration.Neu AndAlso Me.ZalteNia.MasterdossierFreigeben(DataRow) Then
               NumberOfFreigegebenMasterdossiers = NumberOfFreigegebenMasterdossiers + 1
             End If
           Next Row

@@ -365,7 +365,7 @@ Public Class KPAMainForm
                         MessageBox.Show(FehlerNachricht.ToString(), MLString.ml_string(55, "Export nicht möglich"), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                         Praeparatrow.BeginEdit()
                         Praeparatrow("PST_ID") = Global.KPAGlobals.KPAGlobals.PraeparatStatusEnumeration.NeuErfassung
-                        Praeparatrow("PST_NAME") = CStr(Me.ZalteNia.GetPraeparatStatusName(0))
+                        Praeparatrow("PST_NAME") = CStr(Me.ZalteNia.GetPraeparatStatusName(Global.KPAGlobals.KPAGlobals.PraeparatStatusEnumeration.NeuErfassung))
                         Praeparatrow.EndEdit()
                         ' A failed save stops the whole export here without a message.
                         ' Preparations reset earlier in the loop stay reset.

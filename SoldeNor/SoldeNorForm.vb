@@ -368,7 +368,7 @@ Public Class SoldeNorForm
 
                 NewPraeparatRow.Item("PRP_ID") = mKPAGlobals.KPAEncryption.CreateGUID()
                 ' PraeparateFreigeben treats any PST_ID other than 0 as already released.
-                NewPraeparatRow.Item("PST_ID") = 0
+                NewPraeparatRow.Item("PST_ID") = PraeparatStatusEnumeration.NeuErfassung
 
                 ' Call MainForm so that in Databinding Panel, NewPraeparat ist in Binding Manager
                 mBindingManager.Position = mBindingManager.Count - 1

@@ -172,17 +172,17 @@ Partial Public Class ZalteNia
             ' Status is changed only when it is still 0, and linked dossiers are changed only when
             ' they are also still 0. The updates below still run when nothing changed here, so any
             ' other pending edits in these tables are written.
-            If CInt(PraeparatRow("PST_ID")) = 0 Then
-                PraeparatRow("PST_ID") = 2
-                PraeparatRow("PST_NAME") = GetPraeparatStatusName(2)
+            If CInt(PraeparatRow("PST_ID")) = PraeparatStatusEnumeration.NeuErfassung Then
+                PraeparatRow("PST_ID") = PraeparatStatusEnumeration.FreigabeWarten
+                PraeparatRow("PST_NAME") = GetPraeparatStatusName(PraeparatStatusEnumeration.FreigabeWarten)
                 PraeparatRow("PRP_LAST_SAVED") = LastSaved
                 ' Each master dossier linked through OFFLINE_PRAEP_MDS must exist in OFFLINE_MDO.
                 ' If it does not, MDORows(0) throws and the whole release is rolled back.
                 For Each PRPMDRow In MainDataSet.Tables("OFFLINE_PRAEP_MDS").Select("PRP_ID = '" & CStr(PraeparatRow("PRP_ID")) & "'")
                     MDORows = MainDataSet.Tables("OFFLINE_MDO").Select("MDO_ID = '" & CStr(PRPMDRow("MDO_ID")) & "'")
-                    If CInt(MDORows(0)("MDS_ID")) = 0 Then
-                        MDORows(0)("MDS_ID") = 2
-                        MDORows(0)("MDS_NAME") = GetMDOStatusName(2)
+                    If CInt(MDORows(0)("MDS_ID")) = MasterdossierStatusEnumeration.Neu Then
+                        MDORows(0)("MDS_ID") = MasterdossierStatusEnumeration.Freigegeben
+                        MDORows(0)("MDS_NAME") = GetMDOStatusName(MasterdossierStatusEnumeration.Freigegeben)
                         MDORows(0)("MDO_LAST_SAVED") = LastSaved
                     End If
                 Next
@@ -228,9 +228,9 @@ Partial Public Class ZalteNia
         ' Unlike PraeparatFreigeben, no transaction is opened here. A failed update reverts the
         ' DataSet only.
         Try
-            If CInt(MDORow("MDS_ID")) = 0 Then
-                MDORow("MDS_ID") = 2
-                MDORow("MDS_NAME") = GetMDOStatusName(2)
+            If CInt(MDORow("MDS_ID")) = MasterdossierStatusEnumeration.Neu Then
+                MDORow("MDS_ID") = MasterdossierStatusEnumeration.Freigegeben
+                MDORow("MDS_NAME") = GetMDOStatusName(MasterdossierStatusEnumeration.Freigegeben)
                 MDORow("MDO_LAST_SAVED") = Now
             End If
             If Not UpdateMasterdossier() Then Throw New Exception
