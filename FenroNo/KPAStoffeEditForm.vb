@@ -196,7 +196,7 @@ Public Class KPAStoffeEditForm
                 ' matches the specific potency row with the same type and height, so the list
                 ' shows the stored choice.
                 If Not (NeuerStoff Or NeuesEinzelmittel Or mPOT_ID < 0) Then
-                    whereClause = "POT_ID = " & mPOT_ID & " and STFMLD_POT_HOEHE = " & mZUS_POT_HOEHE
+                    whereClause = "POT_ID = " & mPOT_ID & " and STFMLD_POT_HOEHE = " & mZUS_POT_HOEHE.ToString(Globalization.CultureInfo.InvariantCulture)
                 End If
                 ' This runs on every assignment, so STF_ID, GAF_ID and POT_ID must already hold
                 ' the row's values. ReadValuesFromDataRow sets them in that order.

@@ -532,7 +532,7 @@ Partial Public Class ZalteNia
                 ' The E600 lookup filters on the literal GAF_ID 3 rather than on NGAF_ID.
                 Dim where As String = "STF_ID = '" & STF_ID & "' AND GAF_ID = 3"
                 If ExplizitePotenzen And Not Double.IsNaN(Current_POT_HOEHE) Then
-                    where &= " AND STFMLD_POT_HOEHE = " & CStr(Current_POT_HOEHE)
+                    where &= " AND STFMLD_POT_HOEHE = " & Current_POT_HOEHE.ToString(Globalization.CultureInfo.InvariantCulture)
                 End If
 
                 'alle Zeilen zu STF_ID und zu GAF_ID
@@ -597,7 +597,7 @@ Partial Public Class ZalteNia
             ' A NaN Current_POT_HOEHE means no current height, so all rows for the substance and
             ' form are returned. Without explicit potencies the height is never used as a filter.
             If ExplizitePotenzen And Not Double.IsNaN(Current_POT_HOEHE) Then
-                where1 &= " AND STFMLD_POT_HOEHE = " & CStr(Current_POT_HOEHE)
+                where1 &= " AND STFMLD_POT_HOEHE = " & Current_POT_HOEHE.ToString(Globalization.CultureInfo.InvariantCulture)
             End If
 
             Dim fba_rows2() As DataRow = fba_table.Select(where1)
