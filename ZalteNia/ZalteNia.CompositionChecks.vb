@@ -617,9 +617,9 @@ Partial Public Class ZalteNia
                 POT_ID = PotenzierungsartEnumeration.PotenzartUnknown
                 'da keine Aussage über das Limit, E-MAX setzen 
                 POT_HOEHE = 9999999
-                ' Returns before the final normalisation below, so when no row matches, the caller
-                ' receives PotenzartUnknown with 9999999 and a result of True.
-                Return True
+                ' Leaves the Try for the final normalisation below, so when no row matches, the
+                ' caller receives GreaterE with 9999999 and a result of True.
+                Exit Try
             End If
 
             'a) Grenzwert der Konz. als E-Stufe definieren, ohne zu prüfen, ob es sich um eine explizite Potenz handelt

@@ -71,6 +71,31 @@ Public Class PraeparatRegelnTests
         Zutat("Z2", 1, 50)
         Assert.Contains("Gesamtmenge der Stoffe ist nicht zulässig", Meldung())
     End Sub
+
+    <Fact>
+    Public Sub GrenzwertEinerExplizitenPotenz()
+        ' Explizite Potenzen suchen die gemeldete Zeile ihrer Höhe, auch mit Dezimalkomma (deutsches Windows);
+        ' ohne gemeldete Zeile ist der Grenzwert E-Max.
+        Ausfuehren(mDatenbank, "UPDATE STOFF_MELDEVERFAHREN SET POT_ID = ?, STFMLD_POT_HOEHE = ?", 6, 1.5)
+        Dim Daten As ZalteNia = Gestartet(mDatenbank)
+        Dim Art As KPAGlobals.KPAGlobals.PotenzierungsartEnumeration, Hoehe As Double
+        Dim Kultur As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Using Antwort As New Dialoge()
+                Antwort.Knopf("OK")
+                Assert.True(Daten.GetStoffGrenzwert(True, "S1", 1, 6, 1.5, Art, Hoehe))
+            End Using
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = Kultur
+        End Try
+        Assert.Equal(6, CInt(Art))
+        Assert.Equal(1.5, Hoehe)
+
+        Assert.True(Daten.GetStoffGrenzwert(True, "S1", 1, 2, 12, Art, Hoehe))
+        Assert.Equal(KPAGlobals.KPAGlobals.PotenzierungsartEnumeration.GreaterE, Art)
+        Assert.Equal(9999999, Hoehe)
+    End Sub
 #End Region
 
 #Region "Therapierichtung, Herstellverfahren, Applikationsart"
