@@ -1311,9 +1311,9 @@ Public Class KPAStoffeEditForm
 
                     End If
 
-                    ' Only the field is changed here; the height text box keeps its content.
+                    ' The property also shows the new height in the text box.
                     If mPotArtChangedByUser Then
-                        mZUS_POT_HOEHE = potHoehe
+                        ZUS_POT_HOEHE = potHoehe
                     End If
 
                 Else

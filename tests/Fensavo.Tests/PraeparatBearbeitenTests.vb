@@ -358,6 +358,46 @@ Public Class PraeparatBearbeitenTests
             Assert.Equal(4, CInt(Abfrage(mDatenbank, "SELECT ZUS_POT_HOEHE FROM OFFLINE_ZUS")))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub PotenzMitDezimalkommaWirdBearbeitetUndDieNeuePotenzierungsartZeigtIhreHoehe()
+        ' Wie unter einem deutschen Windows: Höhen mit Dezimalkomma.
+        Dim Kultur As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Dim Hoehen As New List(Of String)
+        Try
+            Using Fenster As KPAMain.KPAMainForm = Hauptfenster(mDatenbank)
+                Dim Edit As SoldeNor.KPAPraeparateEditForm = Neu(Fenster, True)
+                Kopf(Edit)
+                Using d As New Dialoge()
+                    d.Mit(Function(f) Suche(f, "arn") AndAlso Spaeter(f, "Übernehmen"))
+                    Druecke(Edit, "StoffAuswahlButton")
+                    d.Knopf("Yes").Mit(Function(f)
+                                           Waehle(f, "PotenzierungsartComboBox", "MV")
+                                           Teil(f, "PotenzhoeheTextBox").Text = "0,005"
+                                           Waehle(f, "QuellenangabeComboBox", "HAB")
+                                           Waehle(f, "HerstellungsverfahrenComboBox", "Verfahren 1")
+                                           Return Dialoge.Druecke(f, "Übernehmen")
+                                       End Function)
+                    Druecke(Edit, "StoffHinzufügenButton")
+                    Klicke(Element(Of DataGrid)(Edit, "ZusammensetzungGrid"), 0)
+                    ' Der Wechsel auf D setzt die Höhe auf den Grenzwert D4, sichtbar wie gespeichert.
+                    d.Mit(Function(f)
+                              Hoehen.Add(Teil(f, "PotenzhoeheTextBox").Text)
+                              Waehle(f, "PotenzierungsartComboBox", "D")
+                              Hoehen.Add(Teil(f, "PotenzhoeheTextBox").Text)
+                              Return Dialoge.Druecke(f, "Übernehmen")
+                          End Function)
+                    Druecke(Edit, "StoffBearbeitenButton")
+                    Assert.Equal({"Stoffliste", "Potenz hinzufügen", "Potenz - Neu", "Potenz - Bearbeiten"}, d.Titel)
+                End Using
+                Assert.Equal({"0,005", "4"}, Hoehen)
+                Assert.Equal({"D|4"}, Zeilen(Edit, "ZusammensetzungGrid", "POT_CODE", "ZUS_POT_HOEHE"))
+            End Using
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = Kultur
+        End Try
+    End Sub
 #End Region
 
 #Region "Masterdossiers und Präzisierungen"
