@@ -1448,7 +1448,7 @@ Public Class KPAStoffeEditForm
     Private Sub SpezifischeTiefstePotenz_SelectedIndexChanged(sender As Object, e As EventArgs) Handles SpezifischeTiefstePotenz.SelectedIndexChanged
         Dim stoffmeldedaten As Object
         Dim row As DataRow
-        stoffmeldedaten = ZalteNia.GetSpezifischePotenz(SpezifischeTiefstePotenz.SelectedValue.ToString)
+        stoffmeldedaten = ZalteNia.GetSpezifischePotenz(Convert.ToString(SpezifischeTiefstePotenz.SelectedValue))
         If Not (stoffmeldedaten Is Nothing Or stoffmeldedaten Is System.DBNull.Value) Then
             row = CType(stoffmeldedaten, DataRow)
             PotenzhoeheTextBox.Text = row("STFMLD_POT_HOEHE").ToString
