@@ -2085,7 +2085,8 @@ Public Class KPAMainForm
 
 #Region "Write DataSetToXML"
     ''' <summary>
-    ''' Writes a DataSet as indented ISO-8859-1 XML. FileMode.Create replaces an existing file.
+    ''' Writes a DataSet with its schema as indented ISO-8859-1 XML and closes the file. FileMode.Create
+    ''' replaces an existing file.
     ''' </summary>
     Public Function WriteDataSetToXML(ByVal filePath As String, ByVal writeDataSet As DataSet) As Boolean
         Dim IsError As Boolean
@@ -2098,7 +2099,7 @@ Public Class KPAMainForm
             XMLWriter1.Formatting = Formatting.Indented
 
             writeDataSet.WriteXml(XMLWriter1, XmlWriteMode.WriteSchema)
-            writeDataSet.WriteXml(XMLWriter1)
+            XMLWriter1.Close()
 
         Catch excpt As Exception
             IsError = True
