@@ -871,7 +871,7 @@ Public Class KPAMainForm
             ' width of about 500 is the most this can return.
             For Index = 0 To totalRows - 1
                 ' calculate each data entry width
-                MS = DataBaseEinheit.MeasureString(CType(MSGrid(Index, ColIndex), String), MSGrid.Font, 500, SF)
+                MS = DataBaseEinheit.MeasureString(Convert.ToString(MSGrid(Index, ColIndex)), MSGrid.Font, 500, SF)
                 'if greater then columnwidth, set to that value
                 If MS.Width > ColWidth Then
                     ColWidth = MS.Width
