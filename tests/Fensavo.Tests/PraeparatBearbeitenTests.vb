@@ -372,13 +372,7 @@ Public Class PraeparatBearbeitenTests
                 Using d As New Dialoge()
                     d.Mit(Function(f) Suche(f, "arn") AndAlso Spaeter(f, "Übernehmen"))
                     Druecke(Edit, "StoffAuswahlButton")
-                    d.Knopf("Yes").Mit(Function(f)
-                                           Waehle(f, "PotenzierungsartComboBox", "MV")
-                                           Teil(f, "PotenzhoeheTextBox").Text = "0,005"
-                                           Waehle(f, "QuellenangabeComboBox", "HAB")
-                                           Waehle(f, "HerstellungsverfahrenComboBox", "Verfahren 1")
-                                           Return Dialoge.Druecke(f, "Übernehmen")
-                                       End Function)
+                    d.Knopf("Yes").Mit(Potenz("0,005", "MV"))
                     Druecke(Edit, "StoffHinzufügenButton")
                     Klicke(Element(Of DataGrid)(Edit, "ZusammensetzungGrid"), 0)
                     ' Der Wechsel auf D setzt die Höhe auf den Grenzwert D4, sichtbar wie gespeichert.
@@ -530,10 +524,10 @@ Public Class PraeparatBearbeitenTests
         Waehle(Edit, "FirmenbasisDossierComboBox", "123456")
     End Sub
 
-    ''' <summary>Füllt den Potenzdialog mit D und dieser Höhe, HAB und Verfahren 1 und übernimmt.</summary>
-    Private Function Potenz(ByVal Hoehe As String) As Func(Of Form, Boolean)
+    ''' <summary>Füllt den Potenzdialog mit dieser Potenzierungsart (sonst D) und Höhe, HAB und Verfahren 1 und übernimmt.</summary>
+    Private Function Potenz(ByVal Hoehe As String, Optional ByVal Art As String = "D") As Func(Of Form, Boolean)
         Return Function(f)
-                   Waehle(f, "PotenzierungsartComboBox", "D")
+                   Waehle(f, "PotenzierungsartComboBox", Art)
                    Teil(f, "PotenzhoeheTextBox").Text = Hoehe
                    Waehle(f, "QuellenangabeComboBox", "HAB")
                    Waehle(f, "HerstellungsverfahrenComboBox", "Verfahren 1")
